@@ -118,7 +118,7 @@ Partial Public Class frmMain
                                 _key = sEvent.Replace(" ", "").Trim.ToLower
                             End If
                             ' Return object
-                            Dim abv As eventAbbreviation = abbreviationsDictionary.Find(Function(t As eventAbbreviation) t.Find_key = _key)
+                            Dim abv As eventAbbreviation = abbreviationsDictionary.Find(Function(t As eventAbbreviation) t.Value = _key)
                             If abv IsNot Nothing Then
                                 _ABR.ResultSymbol = abv.ABV
                             Else
