@@ -131,5 +131,16 @@
         End Set
     End Property
 
+    Private _SAU_ As String = "https://statsapi.mlb.com"
+    ' The base address of the statistics web API
+    Public Property StatsAPI_URL() As String
+        Get
+            Return _SAU_
+        End Get
+        Set(ByVal value As String)
+            _SAU_ = value
+        End Set
+    End Property
+
 
 End Class

@@ -27,10 +27,10 @@ Public Class frmFindGamePk
                 Dim sDate As String = frmMain.dtpPastGame.Value.ToString("MM'/'dd'/'yyyy")
                 ' sSportID and sTeamID are appended as they stand, so they must be set before the
                 ' dialog is shown.
-                sReq = "https://statsapi.mlb.com/api/v1/schedule/?sportId=" + sSportID + "&teamId=" + sTeamID + "&date=" + sDate
+                sReq = frmMain.mySettings.StatsAPI_URL + "/api/v1/schedule/?sportId=" + sSportID + "&teamId=" + sTeamID + "&date=" + sDate
 
             Else
-                sReq = "https://statsapi.mlb.com/api/v1/schedule/?sportId=" + sSportID + "&teamId=" + sTeamID
+                sReq = frmMain.mySettings.StatsAPI_URL + "/api/v1/schedule/?sportId=" + sSportID + "&teamId=" + sTeamID
             End If
             ' Stays disabled until ListGames gets a non-empty dates array from the service.
             btnSelectGame.Enabled = False

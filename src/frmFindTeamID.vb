@@ -24,7 +24,7 @@ Public Class frmFindTeamID
                 If frmMain.chkUsePastGame.Checked = True Then
                     sSearchYear = frmMain.dtpPastGame.Value.ToString("yyyy")
                 End If
-                sURL = "https://statsapi.mlb.com/api/v1/teams?season=" & sSearchYear & "&sportId=" & txtSportID.Text.Trim.ToLower
+                sURL = frmMain.mySettings.StatsAPI_URL & "/api/v1/teams?season=" & sSearchYear & "&sportId=" & txtSportID.Text.Trim.ToLower
             End If
 
             ' Use Selected is enabled again only by a new selection, because the list was just

@@ -559,7 +559,7 @@ Partial Public Class frmMain
         '	http://statsapi.mlb.com/api/v1.1/game/413923/feed/live
 
 
-        API_URL = "http://statsapi.mlb.com/api/v1.1/game/" & gamePk & "/feed/live"
+        API_URL = mySettings.StatsAPI_URL & "/api/v1.1/game/" & gamePk & "/feed/live"
 
 
         AddMessageToLog("Loading Boxscore JSON from " & API_URL, False)

@@ -451,10 +451,10 @@ Partial Public Class frmMain
             ' A past game takes its season from the chosen date; otherwise the season is the
             ' current year.
             sCurrentYear = pastGameDate.ToString("yyyy")
-            tmpURL = "https://statsapi.mlb.com/api/v1/schedule/?season=" & sCurrentYear & "&date=" & sDateStr
+            tmpURL = mySettings.StatsAPI_URL & "/api/v1/schedule/?season=" & sCurrentYear & "&date=" & sDateStr
         Else
             sDateStr = Now.Date.ToString("MM'/'dd'/'yyyy")
-            tmpURL = "https://statsapi.mlb.com/api/v1/schedule/?season=" & sCurrentYear & "&date=" & sDateStr
+            tmpURL = mySettings.StatsAPI_URL & "/api/v1/schedule/?season=" & sCurrentYear & "&date=" & sDateStr
         End If
 
         ' Configured with hydration to ensure "linescore" and "matchup" data is loaded..
@@ -579,7 +579,7 @@ Partial Public Class frmMain
                         For Each sPkStr In lSchedGamePks.ToList()
                             ' The gamePk is trimmed and lower-cased before it goes into the live
                             ' feed URL.
-                            Dim sOTS_Live_URL As String = "http://statsapi.mlb.com/api/v1.1/game/" & sPkStr.Trim.ToLower() & "/feed/live"
+                            Dim sOTS_Live_URL As String = mySettings.StatsAPI_URL & "/api/v1.1/game/" & sPkStr.Trim.ToLower() & "/feed/live"
                             Dim sOTS_Box_JSON As String = ""
 
                             If Me.GetOTSGameGUMBO_JSON(sOTS_Live_URL, sOTS_Box_JSON) Then
