@@ -50,13 +50,15 @@ Public Module Program
     End Function
 
     ''' <summary>
-    ''' Runs the test body on a new thread, where the program's default form instance is its own.
+    ''' Runs the test body on the one thread that shows the program's windows: under Mono every
+    ''' Windows Forms synchronization context posts to the thread that used the first one. The
+    ''' windows are disposed afterwards, so each test gets a new default instance of frmMain.
     ''' </summary>
     Public Sub OnUiThread(ByVal body As Action)
         Dim oFailure As Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
-        Dim tUi As New Thread(
+        Dim oDone As New ManualResetEventSlim()
+        oWork.Add(
             Sub()
-                SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
                 Try
                     body()
                 Catch ex As Exception
@@ -66,12 +68,28 @@ Public Module Program
                     f.Hide()
                     f.Dispose()
                 Next
+                oDone.Set()
             End Sub)
-        tUi.SetApartmentState(ApartmentState.STA)
-        tUi.Start()
-        tUi.Join()
+        oDone.Wait()
         If oFailure IsNot Nothing Then oFailure.Throw()
     End Sub
+
+    Private ReadOnly oWork As New Concurrent.BlockingCollection(Of Action)()
+    Private ReadOnly tUi As Thread = StartUiThread()
+
+    Private Function StartUiThread() As Thread
+        Dim tStart As New Thread(
+            Sub()
+                SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                For Each body As Action In oWork.GetConsumingEnumerable()
+                    body()
+                Next
+            End Sub)
+        tStart.IsBackground = True
+        tStart.SetApartmentState(ApartmentState.STA)
+        tStart.Start()
+        Return tStart
+    End Function
 
     ''' <summary>The main window as the program's start creates it, shown.</summary>
     Public Function StartMain() As frmMain
