@@ -12,6 +12,8 @@ if [ -z "${DISPLAY:-}" ]; then
   pids+=($!)
   export DISPLAY=:97
   sleep 1
+  openbox >/dev/null 2>&1 &
+  pids+=($!)
 fi
 case "${1:-}" in
 test)

@@ -257,11 +257,14 @@ Partial Public Class frmMain
         End If
     End Sub
     Private Sub RestoreFromTray()
-        ' The form is hidden while in the tray, so it is shown before its state is restored.
+        ' The form is hidden while in the tray, so it is shown before its state is restored. Showing
+        ' a minimized form can raise SizeChanged, which would hide it again, so that handler waits.
+        RemoveHandler Me.SizeChanged, AddressOf frmMain_SizeChanged
         Me.Show()
         Me.WindowState = FormWindowState.Normal
         Me.Visible = True
         Me.Activate()
+        AddHandler Me.SizeChanged, AddressOf frmMain_SizeChanged
     End Sub
 
     Private Sub tmrReadStats_Tick(sender As Object, e As EventArgs) Handles tmrReadStats.Tick
