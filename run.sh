@@ -8,9 +8,11 @@ export MONO_IOMAP=all LD_PRELOAD="$PWD/stubs/libmovefileex.so"
 pids=()
 trap 'kill "${pids[@]}" 2>/dev/null' EXIT
 if [ -z "${DISPLAY:-}" ]; then
-  Xvfb :97 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  n=97
+  while [ -e /tmp/.X11-unix/X$n ]; do n=$((n + 1)); done
+  Xvfb :$n -screen 0 1280x1024x24 >/dev/null 2>&1 &
   pids+=($!)
-  export DISPLAY=:97
+  export DISPLAY=:$n
   sleep 1
   openbox >/dev/null 2>&1 &
   pids+=($!)
