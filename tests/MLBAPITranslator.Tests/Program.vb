@@ -3,7 +3,7 @@ Imports System.Threading
 Imports System.Xml.Serialization
 Imports MLBAPI_Translator
 
-' Forms are driven one test at a time, each on a thread of its own.
+' Forms are driven one test at a time, all on the one thread of OnUiThread.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
