@@ -21,12 +21,13 @@ Public Module StatsApi
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
+    ' Dates in the feeds stay the text they are, as the real service sends them.
+    Private ReadOnly oDatesAsText As New Newtonsoft.Json.JsonSerializerSettings With {.DateParseHandling = Newtonsoft.Json.DateParseHandling.None}
+
     ''' <summary>
     ''' Reads the games of the folder and answers requests on a background thread until the
     ''' returned listener is stopped.
     ''' </summary>
-    Private ReadOnly oDatesAsText As New Newtonsoft.Json.JsonSerializerSettings With {.DateParseHandling = Newtonsoft.Json.DateParseHandling.None}
-
     Public Function Start(ByVal sPrefix As String, ByVal sFolder As String) As HttpListener
         Dim lGames As List(Of JObject) = Directory.GetFiles(sFolder, "*.json").Select(Function(f) Newtonsoft.Json.JsonConvert.DeserializeObject(Of JObject)(File.ReadAllText(f), oDatesAsText)).ToList()
         Dim oListener As New HttpListener()
@@ -54,9 +55,9 @@ Public Module StatsApi
         If oRequest.Url.Host = "licensing.example" Then
             sBody = "ERROR"
         ElseIf sPath = "/api/v1/teams" Then
-            Dim oTeams As New JArray(lGames.SelectMany(Function(g) {g.SelectToken("gameData.teams.home"), g.SelectToken("gameData.teams.away")}) _
-                .Where(Function(t) CStr(t("sport")("id")) = oRequest.QueryString("sportId")) _
-                .GroupBy(Function(t) CStr(t("id"))).Select(Function(t) New JObject(New JProperty("id", t.First()("id")), New JProperty("name", t.First()("name")))))
+            Dim oTeams As New JArray(lGames.SelectMany(Function(g) {"home", "away"} _
+                .Where(Function(sSide) CStr(g.SelectToken("gameData.teams." & sSide & ".sport.id")) = oRequest.QueryString("sportId")) _
+                .Select(Function(sSide) Team(g, sSide))).GroupBy(Function(t) CStr(t("id"))).Select(Function(t) t.First()))
             sBody = New JObject(New JProperty("teams", oTeams)).ToString()
         ElseIf sPath = "/api/v1/schedule" Then
             sBody = Schedule(lGames, oRequest.QueryString("sportId"), oRequest.QueryString("teamId"), oRequest.QueryString("date")).ToString()
