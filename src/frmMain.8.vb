@@ -707,9 +707,8 @@ Partial Public Class frmMain
                             Dim sLast2 As String = ""
                             sLast1 = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrLast(0).ToLower().Trim())
                             sLast2 = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrLast(1).ToLower().Trim())
-                            ' Unlike the comma cases, the pieces are joined with nothing, so the
-                            ' apostrophe or backtick is dropped from the result.
-                            sLast = sLast1 & sLast2
+                            ' Here too a backtick comes back as an apostrophe.
+                            sLast = sLast1 & "'" & sLast2
 
                         End If
 

@@ -102,6 +102,8 @@ Public Class LiveGameTests
                 Assert.Equal("Cher||", split("CHER"))
                 Assert.Equal("Pat O'Neil|Pat|O'Neil", split("O'NEIL, PAT"))
                 Assert.Equal("Pat O'Neil|Pat|O'Neil", split("o`neil,pat"))
+                Assert.Equal("Jo Si'Ani|Jo|Si'Ani", split("jo si'ani"))
+                Assert.Equal("Jo Si'Ani|Jo|Si'Ani", split("JO SI`ANI"))
             End Sub)
     End Sub
 
