@@ -150,6 +150,19 @@ Public Module Program
         oBox.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = sButton).PerformClick()
     End Sub
 
+    ''' <summary>Runs open, answers the message box it shows with sButton, and returns that box.</summary>
+    Public Function Answered(ByVal open As Action, ByVal sButton As String) As Form
+        Dim oAnswered As Form = Nothing
+        WhileModal(open,
+            Function()
+                oAnswered = MessageBoxForm()
+                If oAnswered Is Nothing Then Return False
+                Answer(oAnswered, sButton)
+                Return True
+            End Function)
+        Return oAnswered
+    End Function
+
     ''' <summary>Calls one of the program's private methods.</summary>
     Public Function Invoke(ByVal o As Object, ByVal sName As String, ParamArray args As Object()) As Object
         Return o.GetType().GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(o, args)

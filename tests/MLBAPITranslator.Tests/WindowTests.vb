@@ -48,15 +48,8 @@ Public Class WindowTests
             Sub()
                 NewProfile()
                 Dim oMain = StartMain()
-                Dim sHelp As String = Nothing
-                WhileModal(Sub() oMain.btnLeagueCodeHelp.PerformClick(),
-                    Function()
-                        Dim oBox = MessageBoxForm()
-                        If oBox Is Nothing Then Return False
-                        sHelp = oBox.Text & ": " & MessageText(oBox)
-                        Answer(oBox, "OK")
-                        Return True
-                    End Function)
+                Dim oBox = Answered(Sub() oMain.btnLeagueCodeHelp.PerformClick(), "OK")
+                Dim sHelp As String = oBox.Text & ": " & MessageText(oBox)
                 Assert.StartsWith("League IDs: 1 - ", sHelp)
                 Assert.Contains("11 - AAA" & vbCrLf & "12 - AA" & vbCrLf, sHelp)
                 Assert.EndsWith("23 - Atlantic League", sHelp)
@@ -89,18 +82,7 @@ Public Class WindowTests
                 NewProfile()
                 Dim oMain = StartMain()
                 File.Delete(SettingsFile())
-                Dim closeAnswering = Function(sButton As String) As String
-                                         Dim sAsked As String = Nothing
-                                         WhileModal(Sub() oMain.Close(),
-                                             Function()
-                                                 Dim oBox = MessageBoxForm()
-                                                 If oBox Is Nothing Then Return False
-                                                 sAsked = MessageText(oBox)
-                                                 Answer(oBox, sButton)
-                                                 Return True
-                                             End Function)
-                                         Return sAsked
-                                     End Function
+                Dim closeAnswering = Function(sButton As String) MessageText(Answered(Sub() oMain.Close(), sButton))
                 Assert.StartsWith("Are you sure you want to close?", closeAnswering("No"))
                 Application.DoEvents()
                 Assert.False(oMain.IsDisposed)
