@@ -176,8 +176,9 @@ Partial Public Class frmMain
     Private Sub tmrReadStats_Tick(sender As Object, e As EventArgs) Handles tmrReadStats.Tick
         ' The timer stays off for the whole tick because the web calls and DoEvents can take
         ' longer than the interval. DoEvents pumps messages and could otherwise start a second
-        ' Tick inside this one. The timer is switched back on at the end.
+        ' Tick inside this one. The timer is switched back on at the end, even when a step throws.
         tmrReadStats.Enabled = False
+        Try
 
         Dim bChangeToXML As Boolean = False
 
@@ -299,6 +300,7 @@ Partial Public Class frmMain
             Export_CurrentBatter()
         End If
 
+        Finally
         ' This is set to True without a condition, so the label below always reads "Running" after
         ' a tick.
         tmrReadStats.Enabled = True ' return now
@@ -308,6 +310,7 @@ Partial Public Class frmMain
         Else
             lblTimerState.Text = "Stopped"
         End If
+        End Try
     End Sub
 
 #End Region

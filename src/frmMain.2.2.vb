@@ -423,9 +423,9 @@ Partial Public Class frmMain
                     If (bError) Then
                         Exit For
                     Else
-                        ' State checks ignore case. A state whose text is "null" is passed over
-                        ' and the loop moves to the next game.
-                        If Not _JToken_GameCheck.ToString.ToLower = "null" Then
+                        ' State checks ignore case. A missing state, or one whose text is "null",
+                        ' is passed over and the loop moves to the next game.
+                        If _JToken_GameCheck IsNot Nothing AndAlso Not _JToken_GameCheck.ToString.ToLower = "null" Then
                             If Not _JToken_GameCheck.ToString.ToLower = "final" Then
                                 ' if live, preview or some other - take ist
                                 Try

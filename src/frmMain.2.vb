@@ -486,7 +486,9 @@ Partial Public Class frmMain
                             bError = True
                             Exit For
                         End Try
-                        If bError = False Then
+                        ' A game without a state, or past the end of the listed games, is passed
+                        ' over like a "null" state.
+                        If bError = False And _JToken IsNot Nothing Then
                             If _JToken.ToString.ToLower <> "null" Then
                                 If _JToken.ToString.ToLower <> "final" Then
                                     Try

@@ -14,6 +14,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub ReadBatterInfo(ByRef _JObject As JObject, ByVal sHomeOrAway As String, _
                             ByVal sPlayerID As String, ByRef tP As clsPlayer)
+        ' The side is used in the paths below as it is checked: trimmed and lower case.
+        sHomeOrAway = sHomeOrAway.Trim.ToLower
         ' Only a side of "home" or "away" and a numeric ID get past this check. Anything else
         ' returns at once with tP unchanged.
         If ((sHomeOrAway.Trim.ToLower = "home") Or (sHomeOrAway.Trim.ToLower = "away")) AndAlso IsNumeric(sPlayerID) Then

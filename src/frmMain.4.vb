@@ -14,7 +14,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub ReadBatterInfo(ByRef _JObject As JObject, ByVal sHomeOrAway As String, ByVal sPlayerID As String, ByRef tP As clsPlayer)
 
-
+        ' The side is used in the paths below as it is checked: trimmed and lower case.
+        sHomeOrAway = sHomeOrAway.Trim.ToLower
         ' Both the side and the id must pass these checks before anything is read. On any other
         ' input the sub returns without touching tP.
         If sHomeOrAway.Trim.ToLower = "home" Or sHomeOrAway.Trim.ToLower = "away" Then

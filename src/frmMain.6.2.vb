@@ -350,16 +350,14 @@ Partial Public Class frmMain
                         If ExportCLS.HomeTeam.BattingOrder IsNot Nothing Then
                             Dim t As Integer = 0
                             If ExportCLS.HomeTeam.BattingOrder.Length > 0 Then
-                                ' The loop stops at the matching player. Entries before it are set
-                                ' to "false", and entries after it keep whatever flag they had.
-                                ' When no player matches, every entry of this team becomes
+                                ' The matching player is set to "true" and every other entry to
+                                ' "false". When no player matches, every entry of this team becomes
                                 ' "false". The other team's lineup is not touched.
                                 For t = 0 To ExportCLS.HomeTeam.BattingOrder.Length - 1
                                     ' Player_ID is compared exactly against the ID from the feed,
                                     ' with no trimming or case change.
                                     If sPlayerIDAtBat = ExportCLS.HomeTeam.BattingOrder(t).Player_ID Then
                                         ExportCLS.HomeTeam.BattingOrder(t).isCurrentBatter = "true"
-                                        Exit Sub
                                     Else
                                         ExportCLS.HomeTeam.BattingOrder(t).isCurrentBatter = "false"
                                     End If
@@ -378,7 +376,6 @@ Partial Public Class frmMain
                                 For t = 0 To ExportCLS.GuestTeam.BattingOrder.Length - 1
                                     If sPlayerIDAtBat = ExportCLS.GuestTeam.BattingOrder(t).Player_ID Then
                                         ExportCLS.GuestTeam.BattingOrder(t).isCurrentBatter = "true"
-                                        Exit Sub
                                     Else
                                         ExportCLS.GuestTeam.BattingOrder(t).isCurrentBatter = "false"
                                     End If
@@ -392,7 +389,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub DownloadCurrentBatterImage(ByVal sPlayerIDAtBat As String, Optional ByVal sRetImgURL As String = "")
+    Private Sub DownloadCurrentBatterImage(ByVal sPlayerIDAtBat As String, Optional ByRef sRetImgURL As String = "")
         'We only need to download the new image once.
         If sPlayerIDAtBat.Trim <> "" And sPlayerIDAtBat.Trim <> sLastDownloadedBatterID.Trim Then
             AddMessageToLog("Download Headshot for playerID " & sPlayerIDAtBat.ToString)
@@ -412,11 +409,10 @@ Partial Public Class frmMain
                 Try
                     System.IO.File.Copy(mySettings.ExportFolder & sLocalFilename, sExportToFile, True)
                 Catch ex As Exception
-                    'continue
+                    Exit Sub
                 End Try
-                ' The ID is recorded only after a download succeeds, so a failed download is
-                ' retried on every call. It is recorded even when the copy to batter.jpg fails, so
-                ' the copy is not tried again until a different batter comes up.
+                ' The ID is recorded only after the download and the copy to batter.jpg succeed,
+                ' so a failed one is retried on the next call.
                 sLastDownloadedBatterID = sPlayerIDAtBat
             ElseIf DownloadImageFromURL(sDownloadFromURL2, mySettings.ExportFolder, sLocalFilename) = True Then
                 AddMessageToLog("Download Complete")
@@ -424,7 +420,7 @@ Partial Public Class frmMain
                 Try
                     System.IO.File.Copy(mySettings.ExportFolder & sLocalFilename, sExportToFile, True)
                 Catch ex As Exception
-                    'continue
+                    Exit Sub
                 End Try
                 sLastDownloadedBatterID = sPlayerIDAtBat
             Else

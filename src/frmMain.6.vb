@@ -412,15 +412,13 @@ Partial Public Class frmMain
                     Dim bFoundCurrentBatter As Boolean = False
                     Dim i As Integer = 0
                     If ExportCLS.HomeTeam.BattingOrder.Length > 0 Then
-                        ' Entries before the match are set to "false", the match to "true", and
-                        ' the loop then stops, so later entries keep their previous flag. If there
-                        ' is no match, every entry is set to "false".
+                        ' The match is set to "true" and every other entry to "false", so only
+                        ' one batter is marked. If there is no match, every entry is "false".
                         For i = 0 To ExportCLS.HomeTeam.BattingOrder.Length - 1
                             ' Player ids are compared exactly, with no trimming or case folding.
                             If sPlayerIDAtBat = ExportCLS.HomeTeam.BattingOrder(i).Player_ID Then
                                 ExportCLS.HomeTeam.BattingOrder(i).isCurrentBatter = "true"
                                 bFoundCurrentBatter = True
-                                Exit For
                             Else
                                 ExportCLS.HomeTeam.BattingOrder(i).isCurrentBatter = "false"
                             End If
@@ -436,7 +434,6 @@ Partial Public Class frmMain
                             If sPlayerIDAtBat = ExportCLS.GuestTeam.BattingOrder(i).Player_ID Then
                                 ExportCLS.GuestTeam.BattingOrder(i).isCurrentBatter = "true"
                                 bFoundCurrentBatter = True
-                                Exit For
                             Else
                                 ExportCLS.GuestTeam.BattingOrder(i).isCurrentBatter = "false"
                             End If
@@ -452,9 +449,9 @@ Partial Public Class frmMain
     ''' Tries the first headshot source and then the second. On success it saves the image as
     ''' "&lt;id&gt;.jpg" in the export folder and copies it to batter.jpg.
     ''' </summary>
-    Private Sub DownloadCurrentBatterImage(ByVal sPlayerIDAtBat As String, Optional ByVal sRetImgURL As String = "")
-        ' The stored id changes only after a successful download, so a failed id is retried on the
-        ' next call.
+    Private Sub DownloadCurrentBatterImage(ByVal sPlayerIDAtBat As String, Optional ByRef sRetImgURL As String = "")
+        ' The stored id changes only after a successful download and copy, so a failed id is retried
+        ' on the next call.
         If sPlayerIDAtBat.Trim <> "" And sPlayerIDAtBat.Trim <> sLastDownloadedBatterID.Trim Then
             AddMessageToLog("Download Headshot for playerID " & sPlayerIDAtBat.ToString, False)
 
@@ -473,12 +470,11 @@ Partial Public Class frmMain
                 AddMessageToLog("Download Complete", False)
                 sRetImgURL = sHeadshotURL
 
-                ' A copy failure is ignored. batter.jpg may still show the previous batter even
-                ' though the id below moves on.
+                ' On a copy failure the id below is not stored, so the next call tries again.
                 Try
                     File.Copy(mySettings.ExportFolder & sImgFileName, sImgFileNameOutput, True)
                 Catch ex As Exception
-
+                    Exit Sub
                 End Try
 
                 sLastDownloadedBatterID = sPlayerIDAtBat
@@ -489,7 +485,7 @@ Partial Public Class frmMain
                 Try
                     File.Copy(mySettings.ExportFolder & sImgFileName, sImgFileNameOutput, True)
                 Catch ex As Exception
-
+                    Exit Sub
                 End Try
 
                 sLastDownloadedBatterID = sPlayerIDAtBat

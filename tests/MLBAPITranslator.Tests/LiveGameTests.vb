@@ -83,6 +83,11 @@ Public Class LiveGameTests
                 Assert.Equal("501", pick({"Final", "Live", "Preview"}))
                 Assert.Equal("502", pick({"Final", "Final", "Final"}))
                 Assert.Equal("", pick({}))
+
+                ' A game without a state is passed over, even when fewer games are listed than counted.
+                Dim lMissing As New List(Of String)
+                Invoke(oMain, "ExtractOTSGamePks", JObject.Parse("{totalGames:3,dates:[{games:[{gamePk:500},{gamePk:501,status:{abstractGameState:'Live'}}]}]}"), lMissing)
+                Assert.Equal({"501"}, lMissing)
             End Sub)
     End Sub
 
