@@ -41,8 +41,8 @@ Public Class frmFindGamePk
 
     End Sub
     ''' <summary>
-    ''' Returns True only when the status is OK and the body is not blank. sStatus is set only when
-    ''' a response arrives, so after an exception it keeps its earlier value.
+    ''' Returns True only when the status is OK and the body is not blank. sStatus takes the
+    ''' response's status, or the error's message when the request fails.
     ''' </summary>
     Private Function GetJSON_GamePk(ByVal sURL As String, ByRef sRetJSON As String, ByRef sStatus As String) As Boolean
         If sURL.Trim <> "" Then
@@ -77,6 +77,7 @@ Public Class frmFindGamePk
                     response = Nothing
                     req = Nothing
                 Catch ex As Exception
+                    sStatus = ex.Message
                     bError = True
                 Finally
                     GC.Collect()
@@ -105,6 +106,8 @@ Public Class frmFindGamePk
         Try
             jObject = JObject.Parse(sJSON)
         Catch ex As Exception
+            MsgBox("Web Error: " & ex.Message)
+            Return
         End Try
 
         Dim jGames As JArray
@@ -130,7 +133,7 @@ Public Class frmFindGamePk
                                 Try
                                     ' If the date cannot be parsed, the raw text from the service
                                     ' is shown instead.
-                                    Dim dDateTimeZ As DateTime = Convert.ToDateTime(sGameDate)
+                                    Dim dDateTimeZ As DateTime = Convert.ToDateTime(sGameDate, Globalization.CultureInfo.InvariantCulture)
                                     dDateTimeZ = dDateTimeZ.ToLocalTime
                                     sGameDate = dDateTimeZ.ToString
                                 Catch exz As Exception

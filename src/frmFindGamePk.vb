@@ -116,6 +116,7 @@ Public Class frmFindGamePk
                     oHTTPResponse = Nothing
                     oWebReq = Nothing
                 Catch ex As Exception
+                    sStatus = ex.Message
                     bError = True
                 Finally
                     GC.Collect()
@@ -146,6 +147,8 @@ Public Class frmFindGamePk
         Try
             oRootJO = JObject.Parse(sJSON)
         Catch ex As Exception
+            MsgBox("Web Error: " + ex.Message)
+            Return
         End Try
         Dim oJApathDAYS As Newtonsoft.Json.Linq.JArray = CType(oRootJO.SelectToken("$.dates"), Newtonsoft.Json.Linq.JArray)
         If Not oJApathDAYS Is Nothing Then
@@ -164,7 +167,7 @@ Public Class frmFindGamePk
                                 Dim sGamePk As String = CStr(oInnerJO.SelectToken("gamePk"))
                                 Dim sGameTime As String = CStr(oInnerJO.SelectToken("gameDate"))
                                 Try
-                                    Dim dtTest As Date = Convert.ToDateTime(sGameTime)
+                                    Dim dtTest As Date = Convert.ToDateTime(sGameTime, Globalization.CultureInfo.InvariantCulture)
                                     dtTest = dtTest.ToLocalTime
                                     ' If the conversion fails, the raw gameDate text from the
                                     ' service is shown instead.

@@ -39,8 +39,8 @@ Public Class frmFindTeamID
 
     End Sub
     ''' <summary>
-    ''' Returns True only for an OK status with a non-blank body. sStatus is set only when a
-    ''' response arrives.
+    ''' Returns True only for an OK status with a non-blank body. sStatus takes the response's
+    ''' status, or the error's message when the request fails.
     ''' </summary>
     Private Function GetJSON_TeamIDs(ByVal sURL As String, ByRef sRetJSON As String, ByRef sStatus As String) As Boolean
         If sURL.Trim <> "" Then
@@ -73,6 +73,7 @@ Public Class frmFindTeamID
                     response = Nothing
                     req = Nothing
                 Catch ex As Exception
+                    sStatus = ex.Message
                     bError = True
                 Finally
                     GC.Collect()
@@ -101,6 +102,8 @@ Public Class frmFindTeamID
         Try
             jObject = JObject.Parse(sJSON)
         Catch ex As Exception
+            MsgBox("Web Error: " & ex.Message)
+            Return
         End Try
 
         Dim jTeam As JArray

@@ -79,7 +79,7 @@ Public Class frmFindTeamID
 
     ''' <summary>
     ''' Returns True only if no exception was raised, the status is 200 and the body is not blank.
-    ''' HttpWebRequest throws on 4xx and 5xx responses, so sStatus is often left "" on failure.
+    ''' HttpWebRequest throws on 4xx and 5xx responses, and sStatus then takes the error's message.
     ''' </summary>
     Private Function GetJSON_TeamIDs(ByVal sURL As String, ByRef sRetJSON As String, ByRef sStatus As String) As Boolean
         If sURL.Trim <> "" Then
@@ -114,6 +114,7 @@ Public Class frmFindTeamID
                     oResponse = Nothing
                     oRequest = Nothing
                 Catch ex As Exception
+                    sStatus = ex.Message
                     bError = True
                 Finally
                     GC.Collect()
@@ -141,6 +142,8 @@ Public Class frmFindTeamID
         Try
             o = Newtonsoft.Json.Linq.JObject.Parse(sJSON)
         Catch ex As Exception
+            MsgBox("Web Error: " + ex.Message)
+            Return
         End Try
 
         Dim array As Json.Linq.JArray = CType(o.SelectToken("$.teams"), Json.Linq.JArray)

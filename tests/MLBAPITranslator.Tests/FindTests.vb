@@ -36,6 +36,9 @@ Public Class FindTests
     Public Sub FindGameListsTheTeamsGamesOfThePastDateAndSelectFillsTheGameId()
         OnUiThread(
             Sub()
+                ' A day-first culture shows each game on its own day, not with day and month swapped.
+                Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                 NewProfile()
                 Dim oMain = StartMain()
                 oMain.txtSportID.Text = "1"
@@ -54,8 +57,9 @@ Public Class FindTests
                     End Function)
                 Assert.Equal(2, lListed.Count)
                 Assert.Contains(lListed, Function(s) s.EndsWith(" Harbor Gulls VS Summit Bears ID:[1002]"))
-                Assert.Contains(lListed, Function(s) s.EndsWith(" Harbor Gulls VS Valley Foxes ID:[1001]"))
+                Assert.Contains(New Date(2026, 7, 4, 23, 5, 0, DateTimeKind.Utc).ToLocalTime().ToString() & " Harbor Gulls VS Valley Foxes ID:[1001]", lListed)
                 Assert.Equal("1001", oMain.txtGamePk.Text)
+                Threading.Thread.CurrentThread.CurrentCulture = oCulture
             End Sub)
     End Sub
 
@@ -75,6 +79,10 @@ Public Class FindTests
                 oMain.txtSportID.Text = "1"
                 oMain.txtTeamID.Text = "101"
                 Assert.Equal("No games scheduled for this date", ReportOf(Sub() oMain.BtnGetGamePk.PerformClick(), Nothing))
+
+                ' An answer that is not JSON, such as an error page, is reported by both dialogs.
+                Assert.StartsWith("Web Error: Unexpected character", MessageText(Answered(Sub() Invoke(New frmFindTeamID(), "ListTeamIDs", "<html>"), "OK")))
+                Assert.StartsWith("Web Error: Unexpected character", MessageText(Answered(Sub() Invoke(New frmFindGamePk(), "ListGames", "<html>"), "OK")))
             End Sub)
     End Sub
 
