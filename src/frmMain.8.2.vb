@@ -27,7 +27,7 @@ Partial Public Class frmMain
     ''' repeated polls for the same pitcher do not download again. The first source is tried before
     ''' the second.
     ''' </summary>
-    Private Sub DownloadCurrentPitcherImage(ByVal sPlayerID As String, Optional ByVal sRetURL As String = "")
+    Private Sub DownloadCurrentPitcherImage(ByVal sPlayerID As String, Optional ByRef sRetURL As String = "")
         ' sLastDownloadedPitcherID is trimmed here, so it must already hold a string before the
         ' first call.
         If sPlayerID.Trim <> "" And sLastDownloadedPitcherID.Trim <> sPlayerID.Trim Then
@@ -48,16 +48,14 @@ Partial Public Class frmMain
                 AddMessageToLog("Download Complete")
                 sRetURL = sURL2017
                 Try
-                    ' This overwrites pitcher.jpg with the new player's image. A copy failure is
-                    ' ignored, yet the ID is still recorded below, so no retry happens until the
-                    ' pitcher changes.
+                    ' This overwrites pitcher.jpg with the new player's image.
                     File.Copy(mySettings.ExportFolder & sFile, sPitcherFile, True)
                 Catch ex As Exception
-
+                    Exit Sub
                 End Try
 
-                ' The ID is recorded only after a successful download, so a failed fetch is
-                ' retried on the next call.
+                ' The ID is recorded only after a successful download and copy, so a failed one
+                ' is retried on the next call.
                 sLastDownloadedPitcherID = sPlayerID
             ElseIf DownloadImageFromURL(sURL2016, mySettings.ExportFolder, sFile) Then
                 AddMessageToLog("Download Complete")
@@ -66,7 +64,7 @@ Partial Public Class frmMain
                 Try
                     File.Copy(mySettings.ExportFolder & sFile, sPitcherFile, True)
                 Catch ex As Exception
-
+                    Exit Sub
                 End Try
 
                 sLastDownloadedPitcherID = sPlayerID
@@ -314,15 +312,17 @@ Partial Public Class frmMain
                 'create an instance of the XmlSerializer class  
                 Dim s As New XmlSerializer(cls.GetType)
                 'create a new stream and load our settings file into it.
-                Dim reader As New StreamReader(sMainFolder)
-                'Retrieve our settings collection.
+                Using reader As New StreamReader(sMainFolder)
+                    'Retrieve our settings collection.
 
-                cls = CType(s.Deserialize(reader), clsSettings)
-                'Close up our reader.
+                    cls = CType(s.Deserialize(reader), clsSettings)
+                    'Close up our reader.
 
-                reader.Close()
-                reader.Dispose()
+                    reader.Close()
+                    reader.Dispose()
+                End Using
             Catch ex As Exception
+                cls = Nothing
                 If ex.Message Is Nothing Then
                     AddMessageToLog("Settings Load Error", True)
                 Else
@@ -332,8 +332,8 @@ Partial Public Class frmMain
 
             End Try
 
-            ' After a failed load cls is still the empty instance created above, so it is applied
-            ' anyway and its default values replace mySettings and the text boxes.
+            ' After a failed load cls is Nothing, so mySettings and the text boxes keep what they
+            ' held.
             If cls IsNot Nothing Then
                 mySettings = cls
                 AddMessageToLog("Settings Loaded")

@@ -16,7 +16,7 @@ Partial Public Class frmMain
     ''' holds the current pitcher's image. ExportFolder is joined to file names with no separator
     ''' added, so it has to end with a backslash.
     ''' </summary>
-    Private Sub DownloadCurrentPitcherImage(ByVal sPlayerID As String, Optional ByVal sRetURL As String = "")
+    Private Sub DownloadCurrentPitcherImage(ByVal sPlayerID As String, Optional ByRef sRetURL As String = "")
 
         'It's possible that the current pitcher didn't change from last time, so don't spam the mlb website with downloads
         If (sPlayerID.Trim() <> "" And sLastDownloadedPitcherID.Trim() <> sPlayerID.Trim()) Then
@@ -36,12 +36,12 @@ Partial Public Class frmMain
 
                 'Copy file to Current Pitcher Filepath for OBS Access
                 Try
-                    ' A failed copy is ignored and the pitcher is still marked as done, so the
-                    ' copy is not retried until a different pitcher comes up.
+                    ' On a failed copy the pitcher is not marked as done, so the next call tries
+                    ' again.
                     File.Copy((mySettings.ExportFolder & sFileName), sCurrentPitcherFilePath, True)
 
                 Catch ex As Exception
-
+                    Exit Sub
                 End Try
 
                 'Mark this pitcher as done already
@@ -56,7 +56,7 @@ Partial Public Class frmMain
                     File.Copy((mySettings.ExportFolder & sFileName), sCurrentPitcherFilePath, True)
 
                 Catch ex As Exception
-
+                    Exit Sub
                 End Try
 
                 'Mark this pitcher as done already
@@ -366,13 +366,15 @@ Partial Public Class frmMain
 
             Try
                 Dim x As New System.Xml.Serialization.XmlSerializer(cls.GetType)
-                Dim objStreamReader As New System.IO.StreamReader(xmlPath)
-                ' If Deserialize throws, cls still holds the new default clsSettings, so the block
-                ' below replaces mySettings with defaults and overwrites the text boxes.
-                cls = x.Deserialize(objStreamReader)
-                objStreamReader.Close()
-                objStreamReader.Dispose()
+                Using objStreamReader As New System.IO.StreamReader(xmlPath)
+                    ' If Deserialize throws, the reader is still closed and cls is set to Nothing
+                    ' below, so mySettings and the text boxes keep what they held.
+                    cls = x.Deserialize(objStreamReader)
+                    objStreamReader.Close()
+                    objStreamReader.Dispose()
+                End Using
             Catch ex As Exception
+                cls = Nothing
                 If (ex.Message IsNot Nothing) Then
                     Me.AddMessageToLog("Settings Load Error", True)
                     Me.AddMessageToLog(ex.Message.ToString(), True)
