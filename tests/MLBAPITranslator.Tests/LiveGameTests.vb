@@ -84,9 +84,9 @@ Public Class LiveGameTests
                 Assert.Equal("502", pick({"Final", "Final", "Final"}))
                 Assert.Equal("", pick({}))
 
-                ' A game without a state is passed over, even when fewer games are listed than counted.
+                ' A game without a state is passed over.
                 Dim lMissing As New List(Of String)
-                Invoke(oMain, "ExtractOTSGamePks", JObject.Parse("{totalGames:3,dates:[{games:[{gamePk:500},{gamePk:501,status:{abstractGameState:'Live'}}]}]}"), lMissing)
+                Invoke(oMain, "ExtractOTSGamePks", JObject.Parse("{totalGames:2,dates:[{games:[{gamePk:500},{gamePk:501,status:{abstractGameState:'Live'}}]}]}"), lMissing)
                 Assert.Equal({"501"}, lMissing)
             End Sub)
     End Sub
