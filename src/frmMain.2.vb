@@ -1,628 +1,566 @@
 Imports System.IO
+Imports System.Net
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
-Imports System.Net
-Imports System.Math
+Imports System.Data.OleDb
+Imports System.ComponentModel
 Imports System.Threading
+Imports System.Management
+Imports System.Xml
+Imports System.Runtime.InteropServices.Marshal
+Imports Microsoft.VisualBasic.ApplicationServices
 
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmMain
-    Inherits Form
+    Inherits System.Windows.Forms.Form
 
+    Public ExportCLS As clsGame = New clsGame
+    Public mySettings As clsSettings = New clsSettings
+
+    Private lHomePlayerIDs As List(Of String) = New List(Of String)
+    Private lGuestPlayerIDs As List(Of String) = New List(Of String)
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+#Region "Form Handlers"
+
+    Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        'Check user is happy to close 
+        If Not e Is Nothing Then
+            ' Close reason 0 is None. The text match below is true only for UserClosing, so
+            ' shutdown, Task Manager and application-exit closes are never asked to confirm.
+            If e.CloseReason <> 0 Then
+                If e.CloseReason.ToString.ToLower.Contains("user") Then
+                    ' confirm if the user wnts to close 
+                    Dim r As DialogResult = MessageBox.Show("Are you sure you want to close? App should be running to read stats.",
+                                            "Confirm Close",
+                                            MessageBoxButtons.YesNo)
+
+                    ' Cancel the Closing event. 
+                    If r = DialogResult.Cancel Or r = DialogResult.No Then
+                        e.Cancel = True
+                    End If
+                End If
+            End If
+        End If
+
+        ' Settings are written on every close attempt, including ones the user cancels.
+        SaveSettingsXML()
+    End Sub
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Me.Text = "MLBAM API Translator" & " (v" & Application.ProductVersion.ToString & ")"
+
+        AddMessageToLog(" Application Start ", False)
+        AddMessageToLog("Reading Settings..", False)
+        ReadSettingsXML()
+
+        If mySettings.ExportFolder.Trim = "" Then
+            DefineExportFolder(mySettings.ExportFolder)
+        End If
+
+        ' The path is checked again because DefineExportFolder sets it to empty when the folder
+        ' dialog is cancelled. Returning here leaves the timer off, so nothing is ever polled.
+        If mySettings.ExportFolder.Trim = "" Then
+            AddMessageToLog("NO EXPORT FOLDER SELECTED. PROGRAM CANNOT CONTINUE", True)
+            Exit Sub
+        End If
+
+        AddMessageToLog("Note: Content will be written to..", False)
+        AddMessageToLog(mySettings.ExportFolder, False)
+        'ensure name of GUMBO boxscore
+        LocalBoxScoreCopyPath = mySettings.ExportFolder & "GUMBO.json"
+
+        'Name of the RSS file we make
+        LocalOTSCopyPath = mySettings.ExportFolder & "ots.json"
+
+        ''setup past game date
+        dtpPastGame.Format = DateTimePickerFormat.Custom
+        ' The quoted slashes stay literal whatever date separator the current culture uses. The
+        ' URL dates below use the same format, e.g. "07/04/2023".
+        dtpPastGame.CustomFormat = "MM'/'dd'/'yyyy"
+
+        'Check file 
+        If Not isLicensed() Then
+            AddMessageToLog(" !!! PRODUCT IS NOT LICENSED !!! ", False)
+            Exit Sub
+        End If
+
+        CleanOldHeadshots()
+        ' This sleep runs on the UI thread, so the form does not respond for its length.
+        Thread.Sleep(500) ' A short wait for ObraVia startup as a slow machine will miss the first game
+
+        ' An export is written before the first poll, with no game data parsed yet.
+        ExportGameXML() 'blank xml
+
+        Thread.Sleep(500)
+
+        'start timer
+        tmrReadStats.Enabled = True
+
+    End Sub
+
+
+    Private Sub DefineExportFolder(ByRef sPath As String)
+        'check tmp out path
+        Dim sTempPath As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData).ToString & "\ObraVia\tmpStatCrew\"
+        If System.IO.Directory.Exists(sTempPath) Then
+            sPath = sTempPath
+            Exit Sub
+        End If
+
+        'otherwise check their doc folder
+        Dim resultFolderBrowserDialog As DialogResult = Me.FolderBrowserDialog1.ShowDialog(Me)
+
+        ' A FolderBrowserDialog returns OK on a choice. The Yes test never matches.
+        If resultFolderBrowserDialog = DialogResult.OK Or resultFolderBrowserDialog = DialogResult.Yes Then
+            sPath = FolderBrowserDialog1.SelectedPath
+
+            If sPath.EndsWith("\") Then
+                ' ok.
+            Else
+                sPath = sPath & "\"
+            End If
+
+        Else
+            sPath = ""
+        End If
+
+    End Sub
+
+    Private Function isLicensed() As Boolean
+        Dim bRET As Boolean
+
+        'Only check UMI if looks to be running of UMI server, might be remote box
+        If IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\ObraVia\Launchpad\lpcfg32.dll") Then
+            Return True
+        Else
+            Dim sPath As String = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath)
+            If sPath.EndsWith("\") Then
+                'fine
+            Else
+                sPath = sPath & "\"
+            End If
+            sPath = sPath & "mbcfg32.dll"
+            If Not IO.File.Exists(sPath) Then Return False
+        End If
+
+        Return bRET
+    End Function
+
+    Private Sub niTrayIcon_BalloonTipClicked(sender As Object, e As System.EventArgs) Handles niTrayIcon.BalloonTipClicked
+
+        niTrayIcon.Visible = False
+
+        Me.WindowState = FormWindowState.Normal
+        Me.Visible = True
+
+    End Sub
+
+    Private Sub niTrayIcon_Click(sender As Object, e As System.EventArgs) Handles niTrayIcon.Click
+
+    End Sub
+
+
+
+    Private Sub frmMain_SizeChanged(sender As Object, e As System.EventArgs) Handles Me.SizeChanged
+
+
+    End Sub
+#End Region
+
+#Region "Timer"
+
+    Private Sub tmrReadStats_Tick(sender As Object, e As EventArgs) Handles tmrReadStats.Tick
+        ' The timer stays off for the whole tick because the web calls and DoEvents can take
+        ' longer than the interval. DoEvents pumps messages and could otherwise start a second
+        ' Tick inside this one. The timer is switched back on at the end, even when a step throws.
+        tmrReadStats.Enabled = False
+        Try
+
+        Dim bChangeToXML As Boolean = False
+
+        ' The main game is polled only when the game, sport and team IDs are all filled in.
+        ' Out-of-town slots are polled either way.
+        If txtGamePk.Text <> "" And txtSportID.Text <> "" And txtTeamID.Text <> "" Then
+            Dim sTmpJSON As String = ""
+            If GetBoxscoreJSON(sTmpJSON) Then
+                Application.DoEvents()
+                If Not String.IsNullOrEmpty(sTmpJSON) Then
+
+                    ' The comparison ignores case. Only a real difference triggers a parse, and
+                    ' sLastJSONRead starts empty, so the first non-empty response always counts as
+                    ' a change.
+                    If Not sTmpJSON.ToLower = sLastJSONRead.ToLower Then
+                        AddMessageToLog(" Change Detected - Parse JSON", False)
+                        'New JSON detected
+                        lHomePlayerIDs.Clear()
+                        lGuestPlayerIDs.Clear()
+
+                        If Not ExportCLS Is Nothing Then
+
+                            Dim lastExport As clsGame = New clsGame
+                            lastExport = ExportCLS
+
+                            ' Each changed feed is parsed into a fresh clsGame. Only the recent
+                            ' batter and pitcher of each team are carried over, so they survive a
+                            ' parse of a feed that no longer names them.
+                            ExportCLS = New clsGame
+
+                            'copy latest batters
+                            ExportCLS.HomeTeam.RecentBatter = lastExport.HomeTeam.RecentBatter
+                            ExportCLS.HomeTeam.RecentPitcher = lastExport.HomeTeam.RecentPitcher
+
+                            ExportCLS.GuestTeam.RecentBatter = lastExport.GuestTeam.RecentBatter
+                            ExportCLS.GuestTeam.RecentPitcher = lastExport.GuestTeam.RecentPitcher
+                        Else
+                            ExportCLS = New clsGame
+                        End If
+
+
+                        If System.Diagnostics.Debugger.IsAttached Then
+                            WriteLocalCopyOfJSON(sTmpJSON, True)
+                        Else
+                            WriteLocalCopyOfJSON(sTmpJSON, False)
+                        End If
+
+                        ParseBoxScoreJSON(sTmpJSON)
+                        bChangeToXML = True
+
+                        ' The last read is stored only after ParseBoxScoreJSON returns. If that
+                        ' call throws, the same text is seen as new again on the next tick.
+                        sLastJSONRead = sTmpJSON
+
+                    Else
+                        AddMessageToLog("No change in JSON", False)
+                    End If
+
+                Else
+
+                    AddMessageToLog("JSON was NULL", True)
+                    'no json!?!
+
+                End If
+
+            Else
+                AddMessageToLog("Webrequest Failed", True)
+            End If
+        End If
+
+        'OTS go
+        If Not ExportCLS Is Nothing Then
+            ' Out-of-town games are rebuilt from all four slots on every tick, whether or not the
+            ' main game changed. Any slot that returns data sets bChangeToXML, so the files are
+            ' rewritten on that tick.
+            ExportCLS.OutOfTownGames.Clear()
+        End If
+        ' The upper bound matches the four cases in Build_OTS_URL and the four sets of slot text
+        ' boxes. Adding a slot needs all three changed.
+        For iOTSGameCounter As Integer = 1 To 4
+            Dim sOTSURL As String = ""
+
+            ' The URL stays empty for a slot that is not set up. GetOTSJSON returns False on a
+            ' blank URL, so that slot is skipped without a request.
+            Build_OTS_URL(sOTSURL, iOTSGameCounter)
+
+            Dim sOTSJSON As String = ""
+            If GetOTSJSON(sOTSJSON, sOTSURL) Then
+                If Not sOTSJSON.Trim = "" Then
+
+                    ' The slot number is not passed on. Games from every slot go into the same
+                    ' OutOfTownGames list.
+                    Select Case iOTSGameCounter
+                        Case 1
+                            GetSchedGamePk(sOTSJSON)
+                            bChangeToXML = True
+                        Case 2
+                            GetSchedGamePk(sOTSJSON)
+                            bChangeToXML = True
+                        Case 3
+                            GetSchedGamePk(sOTSJSON)
+                            bChangeToXML = True
+                        Case 4
+                            GetSchedGamePk(sOTSJSON)
+                            bChangeToXML = True
+                    End Select
+
+                End If
+            End If 'otherwise, probalby out of date or no game on / etc.
+
+            ' The UI is kept responsive between slot requests. Re-entry is blocked because the
+            ' timer is off until the end of the tick.
+            Application.DoEvents()
+        Next
+
+        'Write XML
+        If bChangeToXML Then
+            ExportGameXML()
+            Export_CurrentBatter()
+        End If
+
+        Finally
+        ' This is set to True without a condition, so the label below always reads "Running" after
+        ' a tick.
+        tmrReadStats.Enabled = True ' return now
+
+        If tmrReadStats.Enabled Then
+            lblTimerState.Text = "Running"
+        Else
+            lblTimerState.Text = "Stopped"
+        End If
+        End Try
+    End Sub
+
+#End Region
+
+#Region "OTS Schedule / Game feed"
+
+    Private Sub Build_OTS_URL(ByRef URL As String, ByRef iOTSGameSlot As Integer)
+        'building schedule URL
+        Dim sBaseURL As String = ""
+
+        ' The season comes from today's year unless a past game is chosen. In that case both the
+        ' season and the date come from the picker.
+        Dim sSeason As String = Now.Year.ToString
+        Dim sDate As String
+
+        'CHECK DATES
+        If chkUsePastGame.Checked Then
+            sDate = dtpPastGame.Value.ToString("MM'/'dd'/'yyyy")
+            sSeason = dtpPastGame.Value.ToString("yyyy")
+
+            sBaseURL = "https://statsapi.mlb.com/api/v1/schedule/?season=" & sSeason & "&date=" & sDate
+
+        Else
+
+            sDate = Now.Date.ToString("MM'/'dd'/'yyyy")
+
+            'USE TODAYS DATE
+            sBaseURL = "https://statsapi.mlb.com/api/v1/schedule/?season=" & sSeason & "&date=" & sDate
+
+        End If
+
+        Dim sSuffix As String = "&hydrate=linescore(matchup)"
+
+
+        Dim bGameFound As Boolean = False
+        ' A slot counts only when both its IDs are non-blank and IsNumeric. The trimmed text is
+        ' what goes into the query.
+        Select Case iOTSGameSlot
+            Case 1
+                If txtOTS_League_ID_1.Text <> "" And txtOTS_Team_ID_1.Text <> "" Then
+                    If IsNumeric(txtOTS_League_ID_1.Text) And IsNumeric(txtOTS_Team_ID_1.Text) Then
+
+                        sBaseURL = sBaseURL & "&sportId=" & txtOTS_League_ID_1.Text.Trim
+                        sBaseURL = sBaseURL & "&teamId=" & txtOTS_Team_ID_1.Text.Trim
+                        bGameFound = True
+
+                    End If
+                End If
+            Case 2
+                If txtOTS_League_ID_2.Text <> "" And txtOTS_Team_ID_2.Text <> "" Then
+                    If IsNumeric(txtOTS_League_ID_2.Text) And IsNumeric(txtOTS_Team_ID_2.Text) Then
+
+                        sBaseURL = sBaseURL & "&sportId=" & txtOTS_League_ID_2.Text.Trim
+                        sBaseURL = sBaseURL & "&teamId=" & txtOTS_Team_ID_2.Text.Trim
+                        bGameFound = True
+
+                    End If
+                End If
+            Case 3
+                If txtOTS_League_ID_3.Text <> "" And txtOTS_Team_ID_3.Text <> "" Then
+                    If IsNumeric(txtOTS_League_ID_3.Text) And IsNumeric(txtOTS_Team_ID_3.Text) Then
+
+                        sBaseURL = sBaseURL & "&sportId=" & txtOTS_League_ID_3.Text.Trim
+                        sBaseURL = sBaseURL & "&teamId=" & txtOTS_Team_ID_3.Text.Trim
+                        bGameFound = True
+
+                    End If
+                End If
+            Case 4
+                If txtOTS_League_ID_4.Text <> "" And txtOTS_Team_ID_4.Text <> "" Then
+                    If IsNumeric(txtOTS_League_ID_4.Text) And IsNumeric(txtOTS_Team_ID_4.Text) Then
+
+                        sBaseURL = sBaseURL & "&sportId=" & txtOTS_League_ID_4.Text.Trim
+                        sBaseURL = sBaseURL & "&teamId=" & txtOTS_Team_ID_4.Text.Trim
+                        bGameFound = True
+
+                    End If
+                End If
+        End Select
+
+        ' The hydrate suffix is added and URL written only for a configured slot. Otherwise the
+        ' caller's value is left unchanged.
+        If bGameFound Then
+            sBaseURL = sBaseURL & sSuffix
+            URL = sBaseURL
+        End If
+    End Sub
     ''' <summary>
-    ''' Fetches the address with GET. Returns True, with the body in sOTSJSON, only for a 200
-    ''' response with a non-blank body. Every error is logged and returns False.
+    ''' This returns True only for a 200 response with a non-blank body, and sJSON is set only in
+    ''' that case. Every failure is logged and returns False, never throws.
     ''' </summary>
-    Private Function GetOTSGameGUMBO_JSON(API_URL As String, ByRef sOTSJSON As String) As Boolean
+    Private Function GetOTSJSON(ByRef sJSON As String, ByVal API_URL As String) As Boolean
+        If API_URL.Trim = "" Then Return False
 
         AddMessageToLog("Loading OTS JSON from " & API_URL, False)
 
         Try
-            ' This sets the protocol for every later request in the process, not just this one.
-            ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
-            Dim Req As HttpWebRequest = WebRequest.Create(API_URL)
-            Req.Method = "GET"
-            ' Timeout bounds GetResponse, and ReadWriteTimeout bounds each read from the stream.
-            ' Both are 5000 ms.
-            Req.Timeout = 5000
-            Req.ReadWriteTimeout = 5000
+            ' This changes the protocol for the whole process, not just this request, and it is
+            ' set again on every call.
+            Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12 'Need to force TSL 1.2 - sometimes causes error
+            Dim loHTTPReq As HttpWebRequest = CType(WebRequest.Create(API_URL), HttpWebRequest)
+            loHTTPReq.Method = "GET"
 
             Try
-                Dim respS As HttpWebResponse = Req.GetResponse()
-
-                Dim DataStream As Stream
-                Dim content As String = ""
-
-                ' 4xx and 5xx responses make GetResponse throw a WebException, which the inner
-                ' Catch handles. This branch only sees other codes such as 204, and those count as
-                ' failure.
-                If respS.StatusCode = HttpStatusCode.OK Then
-                    ' Read the data from the request.
-                    DataStream = respS.GetResponseStream()
-
-                    Dim reader As New StreamReader(DataStream)
-                    ' Read the content.
-                    content = reader.ReadToEnd()
-
-                    ' Cleanup the streams and the response.
-                    reader.Close()
-                    reader.Dispose()
-
-                    DataStream.Close()
+                Dim loHTTPResp As HttpWebResponse = CType(loHTTPReq.GetResponse(), HttpWebResponse)
+                Dim loRespStream As Stream
+                Dim loSR As StreamReader
+                Dim lcHTML As String = ""
+                ' GetResponse throws a WebException for error statuses, so those end up in the
+                ' catch below. This branch sees only other non-200 codes.
+                If loHTTPResp.StatusCode = HttpStatusCode.OK Then
+                    loRespStream = loHTTPResp.GetResponseStream()
+                    loSR = New StreamReader(loRespStream)
+                    lcHTML = loSR.ReadToEnd()
+                    loSR.Close()
+                    loSR.Dispose()
+                    loRespStream.Close()
                 Else
-                    AddMessageToLog("StatusCode : " & respS.StatusCode.ToString, True)
-                    content = ""
+                    AddMessageToLog("StatusCode : " & loHTTPResp.StatusCode.ToString, True)
+                    lcHTML = ""
                 End If
 
-                DataStream = Nothing
-                respS.Close()
-                respS = Nothing
-                Req = Nothing
+                loRespStream = Nothing
+                loHTTPResp.Close()
+                loHTTPResp = Nothing
+                loHTTPReq = Nothing
 
-                ' A body of only whitespace counts as failure. On any False return, sOTSJSON keeps
-                ' the value the caller passed in.
-                If content.Trim <> "" Then
-                    sOTSJSON = content
+                If lcHTML.Trim <> "" Then
+                    sJSON = lcHTML
                     Return True
                 Else
                     Return False
                 End If
-            Catch ex As Exception
-                If ex.Message IsNot Nothing Then
-                    AddMessageToLog(ex.Message, True)
+
+            Catch ehWeb As Exception
+
+                If Not ehWeb.Message Is Nothing Then
+                    AddMessageToLog(ehWeb.Message, True)
                 End If
+                ' if exception = 500 internal = can still try again
                 Return False
             End Try
 
         Catch ex As Exception
-            ' This outer handler catches failures before the request is sent. Examples are
-            ' WebRequest.Create rejecting a malformed address, or the conversion to HttpWebRequest
-            ' failing for a non-HTTP scheme.
-            If ex.Message IsNot Nothing Then
+
+            If Not ex.Message Is Nothing Then
                 AddMessageToLog(ex.Message, True)
             End If
+
             Return False
         End Try
-
     End Function
 
-    ''' <summary>
-    ''' Feed text goes to ExtractOTSGameValues only if it parses as a JSON object. Parse failures
-    ''' are not logged.
-    ''' </summary>
-    Private Sub ParseOTS_JSON(sJSON As String)
+    '''Get Schedule JSON
+    Private Sub GetSchedGamePk(ByVal sSched_JSON As String)
+        AddMessageToLog("GetSchedGamePk", False)
 
-        AddMessageToLog("ParseBoxScoreJSON", False)
+        ' A schedule that fails to parse is dropped with no log entry. The slot then adds no games
+        ' on this tick.
+        If Not String.IsNullOrEmpty(sSched_JSON) Then
+            Dim sched_Obj As JObject = Nothing
 
-        Dim bParseError As Boolean
-
-        ' Null or empty input, and text that fails to parse, return without logging and add
-        ' nothing to OutOfTownGames.
-        If String.IsNullOrEmpty(sJSON) = False Then
-            Dim BoxScoreJSON As New JObject
+            Dim bHadErrors As Boolean
             Try
-                BoxScoreJSON = JObject.Parse(sJSON)
-
+                sched_Obj = JObject.Parse(sSched_JSON)
             Catch ex As Exception
-                bParseError = True
+                bHadErrors = True
             End Try
 
-            If bParseError = False Then
-                If BoxScoreJSON IsNot Nothing Then
-                    ExtractOTSGameValues(BoxScoreJSON)
-                End If
-            End If
-        End If
+            If bHadErrors = False Then
+                If Not sched_Obj Is Nothing Then
 
-    End Sub
+                    Dim listGamePk As New List(Of String)
+                    ExtractOTSGamePks(sched_Obj, listGamePk)
 
-    ''' <summary>
-    ''' Builds one clsGameStatus from a live game feed and appends it to ExportCLS.OutOfTownGames.
-    ''' When ExportCLS is Nothing, the values are read and then dropped.
-    ''' </summary>
-    Private Sub ExtractOTSGameValues(ByRef _JObject As JObject)
+                    'Now check each game#!
+                    If Not listGamePk Is Nothing AndAlso listGamePk.Count > 0 Then
+                        Dim sTmpGamePk As String = ""
+                        ' Each game pk found costs its own feed request on every tick. Four slots
+                        ' with several games each multiply the calls per interval.
+                        For Each sTmpGamePk In listGamePk.ToList
+                            Dim sURL As String = "http://statsapi.mlb.com/api/v1.1/game/" & sTmpGamePk.Trim.ToLower & "/feed/live"
 
-        AddMessageToLog("Extract OTS Values", False)
+                            Dim sGameJSON As String = ""
+                            If GetOTSGameGUMBO_JSON(sURL, sGameJSON) Then
 
-        Dim _JToken As JToken = Nothing
-        Dim bError As Boolean = False
-
-        Dim gameStatus As New clsGameStatus
-
-        Try
-            _JToken = _JObject.SelectToken("$.gameData.status.abstractGameState")
-        Catch ex As Exception
-            bError = True
-        End Try
-        ' bError is never cleared in this method, so once any lookup throws, every later field is
-        ' skipped and the game is not added at the end. A missing path makes SelectToken return
-        ' Nothing rather than throw, and that field keeps its clsGameStatus default.
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.abstractGameState = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.gameData.status.detailedState")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.detailedState = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.gameData.teams.home.shortName")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.homeName = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.gameData.teams.away.shortName")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.guestName = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.currentInning")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.currentInning = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.inningState")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.inningState = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.currentInningOrdinal")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.currentInningOrdinal = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.isTopInning")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            ' Token text is stored as is: a JSON boolean reads as "True" or "False", and a number
-            ' as its digits, e.g. "7".
-            gameStatus.isTopInning = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.teams.home.runs")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Home_Runs = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.teams.away.runs")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Guest_Runs = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.teams.home.hits")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Home_Hits = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.teams.away.hits")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Guest_Hits = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.teams.home.errors")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Home_Errors = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.teams.away.errors")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Guest_Errors = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.teams.home.leftOnBase")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Home_LOB = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.teams.away.leftOnBase")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Guest_LOB = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.balls")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Balls = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.strikes")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Strikes = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.linescore.outs")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Outs = _JToken.ToString
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.plays.currentPlay.matchup.postOnFirst.fullName")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            ' A runner counts as present when the fullName path exists. An empty name keeps the
-            ' base occupied but leaves the last name at its default. Runners keep only the last
-            ' name.
-            gameStatus.Bases_1st_Occupied = True
-            If _JToken.ToString <> "" Then
-                Dim sName As String = _JToken.ToString
-                Dim sFirst As String = ""
-                Dim sLast As String = ""
-
-                ' sLast is passed before sFirst, and the results are read back from these two
-                ' variables, so keep that order.
-                SplitFullNameIntoFirstLast(sName, sLast, sFirst)
-                gameStatus.Bases_1st_LastName = sLast
-            End If
-        Else
-            gameStatus.Bases_1st_Occupied = False
-            gameStatus.Bases_1st_LastName = ""
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.plays.currentPlay.matchup.postOnSecond.fullName")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Bases_2nd_Occupied = True
-            If _JToken.ToString <> "" Then
-                Dim sName As String = _JToken.ToString
-                Dim sFirst As String = ""
-                Dim sLast As String = ""
-
-                SplitFullNameIntoFirstLast(sName, sLast, sFirst)
-                gameStatus.Bases_2nd_LastName = sLast
-            End If
-        Else
-            gameStatus.Bases_2nd_Occupied = False
-            gameStatus.Bases_2nd_LastName = ""
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.plays.currentPlay.matchup.postOnThird.fullName")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-            gameStatus.Bases_3rd_Occupied = True
-            If _JToken.ToString <> "" Then
-                Dim sName As String = _JToken.ToString
-                Dim sFirst As String = ""
-                Dim sLast As String = ""
-
-                SplitFullNameIntoFirstLast(sName, sLast, sFirst)
-                gameStatus.Bases_3rd_LastName = sLast
-            End If
-        Else
-            gameStatus.Bases_3rd_Occupied = False
-            gameStatus.Bases_3rd_LastName = ""
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.plays.currentPlay.matchup.batter.fullName")
-        Catch ex As Exception
-            bError = True
-        End Try
-        ' A missing batter token clears all three batter names. An empty name leaves them at their
-        ' defaults.
-        If bError = False And _JToken IsNot Nothing Then
-            If _JToken.ToString <> "" Then
-                Dim sName As String = _JToken.ToString
-                Dim sFirst As String = ""
-                Dim sLast As String = ""
-
-                SplitFullNameIntoFirstLast(sName, sLast, sFirst)
-                gameStatus.BatterFullName = sName
-                gameStatus.BatterFirsttName = sFirst
-                gameStatus.BatterLastName = sLast
-            End If
-        Else
-            gameStatus.BatterFullName = ""
-            gameStatus.BatterFirsttName = ""
-            gameStatus.BatterLastName = ""
-        End If
-
-        Try
-            _JToken = _JObject.SelectToken("$.liveData.plays.currentPlay.matchup.pitcher.fullName")
-        Catch ex As Exception
-            bError = True
-        End Try
-        ' A missing pitcher token clears all three pitcher names. An empty name leaves them at
-        ' their defaults.
-        If bError = False And _JToken IsNot Nothing Then
-            If _JToken.ToString <> "" Then
-                Dim sName As String = _JToken.ToString
-                Dim sFirst As String = ""
-                Dim sLast As String = ""
-
-                SplitFullNameIntoFirstLast(sName, sLast, sFirst)
-                gameStatus.PitcherFullName = sName
-                gameStatus.PitcherFirsttName = sFirst
-                gameStatus.PitcherLastName = sLast
-            End If
-        Else
-            gameStatus.PitcherFullName = ""
-            gameStatus.PitcherFirsttName = ""
-            gameStatus.PitcherLastName = ""
-        End If
-
-        If bError = False And ExportCLS IsNot Nothing Then
-            ExportCLS.OutOfTownGames.Add(gameStatus)
-        End If
-
-    End Sub
-
-    ''' <summary>
-    ''' Picks one gamePk from a schedule response and appends it to pkList, which must not be
-    ''' Nothing once a gamePk is found.
-    ''' </summary>
-    Private Sub ExtractOTSGamePks(ByRef _JObject As JObject, ByRef pkList As List(Of String))
-
-        AddMessageToLog("Extract OTS GamePk List", False)
-
-        Dim _JToken As JToken = Nothing
-        Dim bError As Boolean = False
-
-        Dim iGames As Integer = 0
-
-        Try
-            _JToken = _JObject.SelectToken("$.totalGames")
-        Catch ex As Exception
-            bError = True
-        End Try
-        If bError = False And _JToken IsNot Nothing Then
-
-            ' Non-numeric totalGames leaves iGames at 0, and an overflow in CInt sets it to -1; in
-            ' both cases nothing is added to pkList.
-            If IsNumeric(_JToken.ToString) = True Then
-                Try
-                    iGames = CInt(_JToken.ToString)
-                Catch ex As Exception
-                    iGames = -1
-                    bError = True
-                End Try
-            End If
-
-            If bError = False And iGames >= 0 Then
-
-                ' With exactly one game, its gamePk is added whatever its state.
-                If iGames = 1 Then
-
-                    Dim gameStatus As New clsGameStatus
-                    Try
-                        _JToken = _JObject.SelectToken("$.dates[0].games[0].gamePk")
-                    Catch ex As Exception
-                        bError = True
-                    End Try
-                    If bError = False AndAlso _JToken IsNot Nothing AndAlso _JToken.ToString <> "" Then
-                        pkList.Add(_JToken.ToString)
-
-                        Return
-                    End If
-                Else
-                    Dim i As Integer = 0
-                    ' With more than one game, scan dates[0].games in order and take the first
-                    ' game whose state is not "final"; if every game is final, the last one is
-                    ' taken. At most one gamePk is added. Example: states Final, Live, Preview add
-                    ' the second game's gamePk.
-                    For i = 0 To iGames - 1 Step 1
-
-                        Dim gameStatus As New clsGameStatus
-                        Try
-                            _JToken = _JObject.SelectToken("$.dates[0].games[" & i.ToString & "].status.abstractGameState")
-                        Catch ex As Exception
-                            bError = True
-                            Exit For
-                        End Try
-                        ' A game without a state, or past the end of the listed games, is passed
-                        ' over like a "null" state.
-                        If bError = False And _JToken IsNot Nothing Then
-                            If _JToken.ToString.ToLower <> "null" Then
-                                If _JToken.ToString.ToLower <> "final" Then
-                                    Try
-                                        _JToken = _JObject.SelectToken("$.dates[0].games[" & i.ToString & "].gamePk")
-                                    Catch ex As Exception
-                                        bError = True
-                                        Exit For
-                                    End Try
-                                    If bError = False And _JToken IsNot Nothing Then
-                                        pkList.Add(_JToken.ToString)
-
-                                        Return
-                                    Else
-                                        Exit For
-                                    End If
-                                ElseIf _JToken.ToString.ToLower = "final" Then
-                                    If i = iGames - 1 Then
-                                        Try
-                                            _JToken = _JObject.SelectToken("$.dates[0].games[" & i.ToString & "].gamePk")
-                                        Catch ex As Exception
-                                            bError = True
-                                            Exit For
-                                        End Try
-                                        If bError = False And _JToken IsNot Nothing Then
-                                            pkList.Add(_JToken.ToString)
-                                            Return
-                                        Else
-                                            Exit For
-                                        End If
-                                    End If
+                                If Not String.IsNullOrEmpty(sGameJSON) Then
+                                    Me.ParseOTS_JSON(sGameJSON)
                                 End If
                             End If
-                        End If
-                    Next
+                        Next
+                    End If
                 End If
             End If
-
         End If
     End Sub
 
-    Private Sub WriteLocalCopyOf_OTSJSON(JSON As String)
 
-        If File.Exists(LocalOTSCopyPath) = True Then
-            AddMessageToLog("Local JSON file exists. Attempting delete..", False)
-            Try
-                File.Delete(LocalOTSCopyPath)
-                AddMessageToLog("Local JSON File Delete Complete.", False)
-            Catch ex As Exception
-                If ex.Message IsNot Nothing Then
-                    AddMessageToLog(ex.Message, True)
-                End If
-            End Try
+    Private Function GetOTSGameGUMBO_JSON(ByVal API_URL As String, ByRef sOTSJSON As String) As Boolean
 
-        End If
-
-        ' WriteAllText replaces any existing file, and its exceptions reach the caller. A failed
-        ' delete above is only logged.
-        File.WriteAllText(LocalOTSCopyPath, JSON)
-        JSON = Nothing
-
-        AddMessageToLog("Local JSON file written", False)
-
-    End Sub
-
-    ''' <summary>
-    ''' Uses the same request pattern as the OTS fetch, with gamePk inserted into the feed address
-    ''' as given. It also overwrites the API_URL field.
-    ''' </summary>
-    Private Function GetBoxscoreJSON(ByRef sJSON As String, gamePk As String) As Boolean
-        '	http://statsapi.mlb.com/api/v1.1/game/413923/feed/live
-
-
-        API_URL = mySettings.StatsAPI_URL & "/api/v1.1/game/" & gamePk & "/feed/live"
-
-
-        AddMessageToLog("Loading Boxscore JSON from " & API_URL, False)
+        AddMessageToLog("Loading OTS JSON from " & API_URL, False)
 
         Try
-            ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
-            Dim Req As HttpWebRequest = WebRequest.Create(API_URL)
-            Req.Method = "GET"
-            Req.Timeout = 5000
-            Req.ReadWriteTimeout = 5000
+            Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12 'Need to force TSL 1.2 - sometimes causes error
+            Dim loHTTPReq As HttpWebRequest = CType(WebRequest.Create(API_URL), HttpWebRequest)
+            loHTTPReq.Method = "GET"
 
             Try
-                Dim respS As HttpWebResponse = Req.GetResponse()
+                Dim loHTTPResp As HttpWebResponse = CType(loHTTPReq.GetResponse(), HttpWebResponse)
+                Dim loRespStream As Stream
+                Dim loSR As StreamReader
+                Dim lcHTML As String = ""
+                If loHTTPResp.StatusCode = HttpStatusCode.OK Then
 
-                Dim DataStream As Stream
-                Dim content As String = ""
-
-                ' 4xx and 5xx responses make GetResponse throw a WebException, which the inner
-                ' Catch handles. This branch only sees other non-200 codes, and those count as
-                ' failure.
-                If respS.StatusCode = HttpStatusCode.OK Then
-                    ' Read the data from the request.
-                    DataStream = respS.GetResponseStream()
-
-                    Dim reader As New StreamReader(DataStream)
-                    ' Read the content.
-                    content = reader.ReadToEnd()
-
-                    ' Cleanup the streams and the response.
-                    reader.Close()
-                    reader.Dispose()
-
-                    DataStream.Close()
+                    loRespStream = loHTTPResp.GetResponseStream()
+                    loSR = New StreamReader(loRespStream)
+                    lcHTML = loSR.ReadToEnd()
+                    loSR.Close()
+                    loSR.Dispose()
+                    loRespStream.Close()
                 Else
-                    AddMessageToLog("StatusCode : " & respS.StatusCode.ToString, True)
-                    content = ""
+                    AddMessageToLog("StatusCode : " & loHTTPResp.StatusCode.ToString, True)
+                    lcHTML = ""
+
                 End If
 
-                DataStream = Nothing
-                respS.Close()
-                respS = Nothing
-                Req = Nothing
+                loRespStream = Nothing
+                loHTTPResp.Close()
+                loHTTPResp = Nothing
+                loHTTPReq = Nothing
 
-                ' A body of only whitespace counts as failure. On any False return, sJSON keeps
-                ' the value the caller passed in.
-                If content.Trim <> "" Then
-                    sJSON = content
+                If lcHTML.Trim <> "" Then
+                    sOTSJSON = lcHTML
                     Return True
                 Else
                     Return False
                 End If
-            Catch ex As Exception
-                If ex.Message IsNot Nothing Then
-                    AddMessageToLog(ex.Message, True)
+
+            Catch ehWeb As Exception
+                If Not ehWeb.Message Is Nothing Then
+                    AddMessageToLog(ehWeb.Message, True)
                 End If
+
                 Return False
             End Try
 
         Catch ex As Exception
-            If ex.Message IsNot Nothing Then
+            If Not ex.Message Is Nothing Then
                 AddMessageToLog(ex.Message, True)
             End If
             Return False
@@ -630,211 +568,32 @@ Partial Public Class frmMain
 
     End Function
 
-    ''' <summary>
-    ''' With bKeepHistory, the file name is the main path plus a minute-second suffix, so the main
-    ''' copy is left in place.
-    ''' </summary>
-    Private Sub WriteLocalCopyOfJSON(JSON As String, Optional bKeepHistory As Boolean = False)
 
-        Dim sPath As String = ""
-
-        If bKeepHistory = True Then
-            ' Minute and second are appended unpadded, straight after the path. Minute 5 second 17
-            ' and minute 51 second 7 both give "517", and each suffix comes round again every
-            ' hour, so an existing file with that name is deleted and replaced.
-            sPath = LocalBoxScoreCopyPath & Now.Minute.ToString & Now.Second.ToString
-        Else
-            sPath = LocalBoxScoreCopyPath
-        End If
-
-        If File.Exists(sPath) = True Then
-            AddMessageToLog("Local JSON file exists. Attempting delete..", False)
-            Try
-                File.Delete(sPath)
-                AddMessageToLog("Local JSON File Delete Complete.", False)
-            Catch ex As Exception
-                If ex.Message IsNot Nothing Then
-                    AddMessageToLog(ex.Message, True)
-                End If
-            End Try
-
-        End If
-
-        ' WriteAllText replaces any existing file, and its exceptions are not caught here, so they
-        ' reach the caller. A failed delete above is only logged.
-        File.WriteAllText(sPath, JSON)
-        JSON = Nothing
-
-        AddMessageToLog("Local JSON file written", False)
-
-    End Sub
-
-    ''' <summary>
-    ''' Reads a full live game feed into ExportCLS. ExportCLS must already be set, because the team
-    ''' and player steps below use it without a check.
-    ''' </summary>
-    Private Sub ParseBoxScoreJSON(sJSON As String)
-
+    Private Sub ParseOTS_JSON(ByVal sJSON As String)
         AddMessageToLog("ParseBoxScoreJSON", False)
 
-        Dim bParseError As Boolean
+        If Not String.IsNullOrEmpty(sJSON) Then
+            'Here we need to create our object from the json:
 
-        ' Null or empty input, and text that fails to parse, return without logging and leave
-        ' ExportCLS untouched.
-        If String.IsNullOrEmpty(sJSON) = False Then
-            Dim BoxScoreJSON As JObject = Nothing
+            Dim boxscore_GUMBO_OBj As New JObject
+            Dim bHadErrors As Boolean
             Try
-                BoxScoreJSON = JObject.Parse(sJSON)
-
+                ' A parse failure leaves bHadErrors set and the game is skipped with no log entry.
+                boxscore_GUMBO_OBj = JObject.Parse(sJSON)
             Catch ex As Exception
-                bParseError = True
+                bHadErrors = True
             End Try
 
-            If bParseError = False Then
-                If BoxScoreJSON IsNot Nothing Then
-                    ExtractGameValues(BoxScoreJSON)
+            If bHadErrors = False Then
+                If Not boxscore_GUMBO_OBj Is Nothing Then
 
-                    ExtractTeamInfo(BoxScoreJSON, True)
-                    ExtractBattingOrder(BoxScoreJSON, True)
-                    ExtractTeamInfo(BoxScoreJSON, False)
-                    ExtractBattingOrder(BoxScoreJSON, False)
+                    ExtractOTSGameValues(boxscore_GUMBO_OBj)
 
-                    ReadBatterIDs(BoxScoreJSON, "home")
-                    ReadBatterIDs(BoxScoreJSON, "away")
-
-                    ReadPitcherIDs(BoxScoreJSON, "home")
-                    ReadPitcherIDs(BoxScoreJSON, "away")
-
-                    ReadBenchIDs(BoxScoreJSON, "home")
-                    ReadBenchIDs(BoxScoreJSON, "away")
-
-                    ReadBullPenIDs(BoxScoreJSON, "home")
-                    ReadBullPenIDs(BoxScoreJSON, "away")
-
-                    BuildRosterAndStats(BoxScoreJSON, "home")
-                    BuildRosterAndStats(BoxScoreJSON, "away")
-
-                    Dim sBatterID As String = ""
-                    Dim sPitcherID As String = ""
-                    Dim sTeamAtBatID As String = ""
-                    Dim sTeamNotAtBatID As String = ""
-
-                    LocateCurrentBatterPitcherTeamIDAtBat(BoxScoreJSON, sBatterID, sPitcherID, sTeamAtBatID, sTeamNotAtBatID)
-
-                    ' Only the side whose API_ID matches sTeamAtBatID is updated, comparing
-                    ' without case or surrounding spaces. If neither matches, both teams keep
-                    ' their earlier RecentPitcher and RecentBatter.
-                    Dim pitcher As New clsPlayer
-
-                    '---------------------------------------------------------------------
-                    '	SET RECENT PLAYER INFORMATION
-                    '---------------------------------------------------------------------
-                    If ExportCLS.HomeTeam.API_ID.Trim.ToLower = sTeamAtBatID.Trim.ToLower Then
-                        ReadPitcherInfo(BoxScoreJSON, "home", sPitcherID.Trim.ToLower, pitcher)
-                        If pitcher IsNot Nothing Then
-                            ExportCLS.HomeTeam.RecentPitcher = pitcher
-                        End If
-                    ElseIf ExportCLS.GuestTeam.API_ID.Trim.ToLower = sTeamAtBatID.Trim.ToLower Then
-                        ReadPitcherInfo(BoxScoreJSON, "away", sPitcherID.Trim.ToLower, pitcher)
-                        If pitcher IsNot Nothing Then
-                            ExportCLS.GuestTeam.RecentPitcher = pitcher
-                        End If
-                    End If
-
-                    Dim batter As New clsPlayer
-                    ' The batter is read from the other side's data and stored on that side's
-                    ' team, so a home match updates the guest team's RecentBatter.
-                    If ExportCLS.HomeTeam.API_ID.Trim.ToLower = sTeamAtBatID.Trim.ToLower Then
-                        ReadBatterInfo(BoxScoreJSON, "away", sBatterID.Trim.ToLower, batter)
-                        ReadBatterAtBats(BoxScoreJSON, sBatterID.Trim.ToLower, batter)
-
-                        If batter IsNot Nothing Then
-                            ExportCLS.GuestTeam.RecentBatter = batter
-                        End If
-
-                    ElseIf ExportCLS.GuestTeam.API_ID.Trim.ToLower = sTeamAtBatID.Trim.ToLower Then
-                        ReadBatterInfo(BoxScoreJSON, "home", sBatterID.Trim.ToLower, batter)
-                        ReadBatterAtBats(BoxScoreJSON, sBatterID.Trim.ToLower, batter)
-
-                        If batter IsNot Nothing Then
-                            ExportCLS.HomeTeam.RecentBatter = batter
-                        End If
-
-                    End If
-
-                    ' These four reads expect every RecentPitcher and RecentBatter to be set
-                    ' already, including the sides not updated above.
-                    AddMessageToLog("Home Pitcher = " & ExportCLS.HomeTeam.RecentPitcher.fullName, False)
-                    AddMessageToLog("Home Batter = " & ExportCLS.HomeTeam.RecentBatter.fullName, False)
-                    AddMessageToLog("Guest Pitcher = " & ExportCLS.GuestTeam.RecentPitcher.fullName, False)
-                    AddMessageToLog("Guest Batter = " & ExportCLS.GuestTeam.RecentBatter.fullName, False)
-                    '---------------------------------------------------------------------
-
-                    'find out who's team is at bat
-
-                    Dim sTeam As String = ""
-                    Dim sOppositeTeam As String = ""
-
-                    FindTeamAtBat(BoxScoreJSON, sTeam)
-
-                    ' Blank text sets HomeAtBat to False. Any non-blank value other than "home" or
-                    ' "away" leaves HomeAtBat as it was and sOppositeTeam empty, which makes the
-                    ' current pitcher blank below.
-                    If sTeam.Trim <> "" Then
-
-                        If sTeam.Trim.ToLower = "away" Then
-                            'home team is NOT at bat
-                            ExportCLS.HomeAtBat = False
-                            sOppositeTeam = "home"
-                        ElseIf sTeam.Trim.ToLower = "home" Then
-                            'home team is at bat
-                            ExportCLS.HomeAtBat = True
-                            sOppositeTeam = "away"
-
-                        End If
-                    Else
-                        sTeam = ""
-                        sOppositeTeam = ""
-                        ExportCLS.HomeAtBat = False
-                    End If
-
-
-                    'current batter that is at bat
-                    If sBatterID.Trim <> "" And sTeam.Trim <> "" Then
-                        ' The current batter is read from the batting side's data, and his at-bats
-                        ' are added. With no batter ID or team, CurrentBatter becomes an empty
-                        ' clsPlayer instead of keeping the last one.
-                        Dim currentBatter As New clsPlayer
-                        ReadBatterInfo(BoxScoreJSON, sTeam, sBatterID.Trim.ToLower, currentBatter)
-
-                        ReadBatterAtBats(BoxScoreJSON, sBatterID.Trim.ToLower, currentBatter)
-
-
-                        ExportCLS.CurrentBatter = currentBatter
-                    Else
-                        If ExportCLS IsNot Nothing Then
-                            ExportCLS.CurrentBatter = New clsPlayer
-                        Else
-                            ExportCLS.CurrentBatter = New clsPlayer
-                        End If
-                    End If
-
-                    'current pitcher
-                    If sPitcherID.Trim <> "" And sOppositeTeam.Trim <> "" Then
-                        ' The pitcher is read from the fielding side's data. With no pitcher ID or
-                        ' opposite team, CurrentPitcher becomes an empty clsPlayer.
-                        Dim currentPitcher As New clsPlayer
-                        ReadPitcherInfo(BoxScoreJSON, sOppositeTeam, sPitcherID.Trim.ToLower, currentPitcher)
-                        ExportCLS.CurrentPitcher = currentPitcher
-                    Else
-                        If ExportCLS IsNot Nothing Then
-                            ExportCLS.CurrentPitcher = New clsPlayer
-                        End If
-                    End If
                 End If
             End If
         End If
-
     End Sub
+
+#End Region
 
 End Class
