@@ -159,7 +159,7 @@ Public Class frmFindGamePk
                     Dim oJApathGAMES As Newtonsoft.Json.Linq.JArray = CType(oRootJO.SelectToken("$.dates[" + iTotDaysCounter.ToString + "].games"), Newtonsoft.Json.Linq.JArray)
                     If Not oJApathGAMES Is Nothing Then
                         If oJApathGAMES.Count > 0 Then
-                            Dim alSEP As New List(Of String)
+                            Dim lGameEntries As New List(Of String)
                             Dim iCounter As Integer = 0
                             For iCounter = 0 To oJApathGAMES.Count - 1
                                 Dim oInnerJO As JObject = JObject.Parse(oJApathGAMES(iCounter).ToString)
@@ -167,11 +167,11 @@ Public Class frmFindGamePk
                                 Dim sGamePk As String = CStr(oInnerJO.SelectToken("gamePk"))
                                 Dim sGameTime As String = CStr(oInnerJO.SelectToken("gameDate"))
                                 Try
-                                    Dim dtTest As Date = Convert.ToDateTime(sGameTime, Globalization.CultureInfo.InvariantCulture)
-                                    dtTest = dtTest.ToLocalTime
+                                    Dim dtGameTime As Date = Convert.ToDateTime(sGameTime, Globalization.CultureInfo.InvariantCulture)
+                                    dtGameTime = dtGameTime.ToLocalTime
                                     ' If the conversion fails, the raw gameDate text from the
                                     ' service is shown instead.
-                                    sGameTime = dtTest.ToString
+                                    sGameTime = dtGameTime.ToString
                                 Catch ex As Exception
 
                                 End Try
@@ -182,14 +182,14 @@ Public Class frmFindGamePk
                                 If sGamePk.Trim <> "" And sGameTime.Trim <> "" And sVisTeam.Trim <> "" Then
                                     ' btnSelectGame_Click takes the id from between the first "["
                                     ' and the first "]", e.g. "ID:[12345]" gives "12345".
-                                    alSEP.Add(sGameTime & " " & sHomeTeam & " VS " & sVisTeam & " ID:[" & sGamePk & "]")
+                                    lGameEntries.Add(sGameTime & " " & sHomeTeam & " VS " & sVisTeam & " ID:[" & sGamePk & "]")
                                 End If
 
 
                             Next iCounter
-                            alSEP.Sort()
+                            lGameEntries.Sort()
                             Dim sGame As String = ""
-                            For Each sGame In alSEP
+                            For Each sGame In lGameEntries
                                 lstGames.Items.Add(sGame)
                             Next
 

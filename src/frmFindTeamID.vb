@@ -64,14 +64,14 @@ Public Class frmFindTeamID
         If e.Error IsNot Nothing Then
             MsgBox("Web Error: " + e.Error.Message)
         Else
-            Dim sResults As TeamIDLoadResult = TryCast(e.Result, TeamIDLoadResult)
-            If sResults IsNot Nothing Then
-                If sResults.Success = True Then
-                    If sResults.JSON.Trim <> "" Then
-                        ListTeamIDs(sResults.JSON)
+            Dim oResult As TeamIDLoadResult = TryCast(e.Result, TeamIDLoadResult)
+            If oResult IsNot Nothing Then
+                If oResult.Success = True Then
+                    If oResult.JSON.Trim <> "" Then
+                        ListTeamIDs(oResult.JSON)
                     End If
                 Else
-                    MsgBox("Web Error: " + sResults.Status)
+                    MsgBox("Web Error: " + oResult.Status)
                 End If
             End If
         End If
@@ -100,8 +100,7 @@ Public Class frmFindTeamID
                     If oResponse.StatusCode = HttpStatusCode.OK Then
                         oStream = oResponse.GetResponseStream
                         Dim oSR As New StreamReader(oStream)
-                        Dim sTempJSON As String = oSR.ReadToEnd
-                        sRetJSON = sTempJSON
+                        sRetJSON = oSR.ReadToEnd
 
                         oSR.Close()
                         oSR.Dispose()
@@ -138,22 +137,22 @@ Public Class frmFindTeamID
     End Function
 
     Private Sub ListTeamIDs(ByVal sJSON As String)
-        Dim o As Newtonsoft.Json.Linq.JObject = Nothing
+        Dim oRoot As Newtonsoft.Json.Linq.JObject = Nothing
         Try
-            o = Newtonsoft.Json.Linq.JObject.Parse(sJSON)
+            oRoot = Newtonsoft.Json.Linq.JObject.Parse(sJSON)
         Catch ex As Exception
             MsgBox("Web Error: " + ex.Message)
             Return
         End Try
 
-        Dim array As Json.Linq.JArray = CType(o.SelectToken("$.teams"), Json.Linq.JArray)
-        If array IsNot Nothing AndAlso array.Count > 0 Then
+        Dim oTeams As Json.Linq.JArray = CType(oRoot.SelectToken("$.teams"), Json.Linq.JArray)
+        If oTeams IsNot Nothing AndAlso oTeams.Count > 0 Then
             Dim sCurEntries As New List(Of String)
             Dim iCount As Integer = 0
-            For iCount = 0 To array.Count - 1
-                Dim [tO] As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.Linq.JObject.Parse(array(iCount).ToString())
-                Dim sName As String = CStr([tO].SelectToken("name"))
-                Dim sID As String = CStr([tO].SelectToken("id"))
+            For iCount = 0 To oTeams.Count - 1
+                Dim oTeam As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.Linq.JObject.Parse(oTeams(iCount).ToString())
+                Dim sName As String = CStr(oTeam.SelectToken("name"))
+                Dim sID As String = CStr(oTeam.SelectToken("id"))
 
                 If sName.Trim <> "" And sID.Trim <> "" Then
                     sCurEntries.Add(sName & "   ID:[" & sID & "]")

@@ -50,7 +50,7 @@ Partial Public Class frmMain
         SaveSettingsXML()
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = "MLBAM API Translator" & " (v" & Application.ProductVersion.ToString & ")"
 
         AddMessageToLog(" Application Start ", False)

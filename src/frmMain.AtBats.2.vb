@@ -9,7 +9,7 @@ Partial Public Class frmMain
     ''' event, an event type and an inning. Fields are written as they are read, so a False result
     ''' can still leave _ABR partly changed.
     ''' </summary>
-    Private Function RetrurnEventDetails(ByVal sEvent_JSON As String, ByRef _ABR As clsAtBatResult) As Boolean
+    Private Function ReturnEventDetails(ByVal sEvent_JSON As String, ByRef _ABR As clsAtBatResult) As Boolean
         ' Empty or blank input skips everything, and the function returns False, the Boolean
         ' default.
         If sEvent_JSON.Trim <> "" Then

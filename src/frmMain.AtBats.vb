@@ -20,7 +20,7 @@ Partial Public Class frmMain
 
                 ' The id is placed in the filter unquoted and compared as a number, which is why
                 ' it must pass IsNumeric first.
-                Dim path2 As String = ("$.liveData.plays.allPlays[?(@.matchup.batter.id == " & sPlayerID.ToString.Trim & ")]")
+                Dim path2 As String = ("$.liveData.plays.allPlays[?(@.matchup.batter.id == " & sPlayerID.Trim & ")]")
 
                 query_LINQ = _JObject.SelectTokens(path2)
 

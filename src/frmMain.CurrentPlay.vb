@@ -409,7 +409,6 @@ Partial Public Class frmMain
         If _JObject IsNot Nothing And TeamAtBat.Trim <> "" And sPlayerIDAtBat.Trim <> "" Then
             If TeamAtBat.ToLower.Trim = "home" Then
                 If ExportCLS IsNot Nothing AndAlso ExportCLS.HomeTeam IsNot Nothing AndAlso ExportCLS.HomeTeam.BattingOrder IsNot Nothing Then
-                    Dim bFoundCurrentBatter As Boolean = False
                     Dim i As Integer = 0
                     If ExportCLS.HomeTeam.BattingOrder.Length > 0 Then
                         ' The match is set to "true" and every other entry to "false", so only
@@ -418,7 +417,6 @@ Partial Public Class frmMain
                             ' Player ids are compared exactly, with no trimming or case folding.
                             If sPlayerIDAtBat = ExportCLS.HomeTeam.BattingOrder(i).Player_ID Then
                                 ExportCLS.HomeTeam.BattingOrder(i).isCurrentBatter = "true"
-                                bFoundCurrentBatter = True
                             Else
                                 ExportCLS.HomeTeam.BattingOrder(i).isCurrentBatter = "false"
                             End If
@@ -427,13 +425,11 @@ Partial Public Class frmMain
                 End If
             ElseIf TeamAtBat.ToLower.Trim = "away" Then
                 If ExportCLS IsNot Nothing AndAlso ExportCLS.GuestTeam IsNot Nothing AndAlso ExportCLS.GuestTeam.BattingOrder IsNot Nothing Then
-                    Dim bFoundCurrentBatter As Boolean = False
                     Dim i As Integer = 0
                     If ExportCLS.GuestTeam.BattingOrder.Length > 0 Then
                         For i = 0 To ExportCLS.GuestTeam.BattingOrder.Length - 1
                             If sPlayerIDAtBat = ExportCLS.GuestTeam.BattingOrder(i).Player_ID Then
                                 ExportCLS.GuestTeam.BattingOrder(i).isCurrentBatter = "true"
-                                bFoundCurrentBatter = True
                             Else
                                 ExportCLS.GuestTeam.BattingOrder(i).isCurrentBatter = "false"
                             End If
@@ -453,7 +449,7 @@ Partial Public Class frmMain
         ' The stored id changes only after a successful download and copy, so a failed id is retried
         ' on the next call.
         If sPlayerIDAtBat.Trim <> "" And sPlayerIDAtBat.Trim <> sLastDownloadedBatterID.Trim Then
-            AddMessageToLog("Download Headshot for playerID " & sPlayerIDAtBat.ToString, False)
+            AddMessageToLog("Download Headshot for playerID " & sPlayerIDAtBat, False)
 
             Dim sImgFileName As String = sPlayerIDAtBat.Trim & ".jpg"
             ' ExportFolder is joined by plain concatenation, so it must end with a path separator.
@@ -525,7 +521,6 @@ Partial Public Class frmMain
                     Dim _JArray As JArray = JArray.Parse(_JObject.SelectToken("$.liveData.boxscore.teams." & sTeamPitching & ".pitchers").ToString)
 
                     For Each sLoopPitcherID In _JArray
-                        Dim iCurrentPitchCount As Integer = 0
                         ' Player entries are keyed as "ID" plus the id, so id 123 is looked up
                         ' under players.ID123. The comparison is case-insensitive against "TRUE".
                         If _JObject.SelectToken("$.liveData.boxscore.teams." & sTeamPitching & ".players.ID" & sLoopPitcherID & ".gameStatus.isCurrentPitcher").ToString.ToUpper = "TRUE" Then
@@ -543,7 +538,6 @@ Partial Public Class frmMain
                         Dim _JArray As JArray = JArray.Parse(_JObject.SelectToken("$.liveData.boxscore.teams." & sTeamPitching & ".bullpen").ToString)
 
                         For Each sLoopPitcherID In _JArray
-                            Dim iCurrentPitchCount As Integer = 0
                             If _JObject.SelectToken("$.liveData.boxscore.teams." & sTeamPitching & ".players.ID" & sLoopPitcherID & ".gameStatus.isCurrentPitcher").ToString.ToUpper = "TRUE" Then
                                 bFoundPitcher = True
                                 Exit For

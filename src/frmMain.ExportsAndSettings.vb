@@ -7,8 +7,6 @@ Imports System.Threading
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    'Required by the Windows Form Designer
-
 #Region " Web Related"
 
     ''' <summary>
@@ -20,7 +18,7 @@ Partial Public Class frmMain
 
         'It's possible that the current pitcher didn't change from last time, so don't spam the mlb website with downloads
         If (sPlayerID.Trim() <> "" And sLastDownloadedPitcherID.Trim() <> sPlayerID.Trim()) Then
-            Me.AddMessageToLog("Download Headshot for playerID " & sPlayerID.ToString())
+            Me.AddMessageToLog("Download Headshot for playerID " & sPlayerID)
 
             'Create full filepath for character portrait
             Dim sFileName As String = sPlayerID.Trim() & ".jpg"
@@ -268,8 +266,8 @@ Partial Public Class frmMain
         Dim sGamePK As String = ""
 
         Dim frmFind As New frmFindGamePk()
-        frmFind.sTeamID = txtTeamID.Text.ToString()
-        frmFind.sSportID = txtSportID.Text.ToString()
+        frmFind.sTeamID = txtTeamID.Text
+        frmFind.sSportID = txtSportID.Text
 
         frmFind.ShowDialog(Me)
         sGamePK = frmFind.sSelectedGamePk
@@ -377,7 +375,7 @@ Partial Public Class frmMain
                 cls = Nothing
                 If (ex.Message IsNot Nothing) Then
                     Me.AddMessageToLog("Settings Load Error", True)
-                    Me.AddMessageToLog(ex.Message.ToString(), True)
+                    Me.AddMessageToLog(ex.Message, True)
                 Else
                     Me.AddMessageToLog("Settings Load Error", True)
                 End If
@@ -598,15 +596,15 @@ Partial Public Class frmMain
         If (sName.Contains(", ")) Then
             ' The split count of 2 cuts only at the first comma, so any later commas stay in the
             ' first-name part.
-            Dim arrTeams As String() = sName.Split(New Char() {","c}, 2)
+            Dim arrNames As String() = sName.Split(New Char() {","c}, 2)
 
-            If (arrTeams IsNot Nothing) AndAlso (arrTeams.Length >= 2) AndAlso (arrTeams(0) IsNot Nothing) And (arrTeams(1) IsNot Nothing) Then
+            If (arrNames IsNot Nothing) AndAlso (arrNames.Length >= 2) AndAlso (arrNames(0) IsNot Nothing) And (arrNames(1) IsNot Nothing) Then
                 Dim sLast As String = ""
                 Dim sFirst As String = ""
 
                 'Change case
-                sLast = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrTeams(0).ToLower().Trim())
-                sFirst = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrTeams(1).ToLower().Trim())
+                sLast = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrNames(0).ToLower().Trim())
+                sFirst = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrNames(1).ToLower().Trim())
 
                 'Special Fix for Si'Ani
                 If (sLast.Contains("'") Or sLast.Contains("`")) Then
@@ -639,15 +637,15 @@ Partial Public Class frmMain
 
         ElseIf (sName.Contains(",")) Then
 
-            Dim arrTeams As String() = sName.Split(New Char() {","c}, 2)
+            Dim arrNames As String() = sName.Split(New Char() {","c}, 2)
 
-            If (arrTeams IsNot Nothing) AndAlso (arrTeams.Length >= 2) AndAlso (arrTeams(0) IsNot Nothing) And (arrTeams(1) IsNot Nothing) Then
+            If (arrNames IsNot Nothing) AndAlso (arrNames.Length >= 2) AndAlso (arrNames(0) IsNot Nothing) And (arrNames(1) IsNot Nothing) Then
                 Dim sLast As String = ""
                 Dim sFirst As String = ""
 
                 'Change case
-                sLast = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrTeams(0).ToLower().Trim())
-                sFirst = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrTeams(1).ToLower().Trim())
+                sLast = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrNames(0).ToLower().Trim())
+                sFirst = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrNames(1).ToLower().Trim())
 
                 'Special Fix for Si'Ani
                 If (sLast.Contains("'") Or sLast.Contains("`")) Then
@@ -683,15 +681,15 @@ Partial Public Class frmMain
             If (sName.Contains(" ")) Then
                 ' Splits at the first space only, so "john van doe" gives first name "John" and
                 ' last name "Van Doe".
-                Dim arrTeams As String() = sName.Split(New Char() {" "c}, 2)
+                Dim arrNames As String() = sName.Split(New Char() {" "c}, 2)
 
-                If (arrTeams IsNot Nothing) AndAlso (arrTeams.Length >= 2) AndAlso (arrTeams(0) IsNot Nothing) And (arrTeams(1) IsNot Nothing) Then
+                If (arrNames IsNot Nothing) AndAlso (arrNames.Length >= 2) AndAlso (arrNames(0) IsNot Nothing) And (arrNames(1) IsNot Nothing) Then
                     Dim sLast As String = ""
                     Dim sFirst As String = ""
 
                     'Change case
-                    sLast = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrTeams(1).ToLower().Trim())
-                    sFirst = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrTeams(0).ToLower().Trim())
+                    sLast = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrNames(1).ToLower().Trim())
+                    sFirst = Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(arrNames(0).ToLower().Trim())
 
                     'Special Fix for Si'Ani
                     If (sLast.Contains("'") Or sLast.Contains("`")) Then
@@ -850,8 +848,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Function PublishWithRetry(ByVal tmpPath As String, ByVal xmlPath As String) As Boolean
 
-        Const MOVEFILE_REPLACE_EXISTING As UInteger = 1
-        Const cbMaxTries As Integer = 4
+        Const nMaxTries As Integer = 4
         Const nTotalLockoutMSecs As Integer = 1000 'approx. 1 second
 
         ' 1000 \ 40 = 25 msecs before the first retry. The value doubles after each sleep (25, 50,
@@ -884,9 +881,9 @@ Partial Public Class frmMain
 
             ' On the last attempt there is no sleep; the failure is logged and the caller deletes
             ' the leftover temp file.
-            If (nTry = cbMaxTries) Then
+            If (nTry = nMaxTries) Then
                 'Lockout occurred after all retries
-                AddMessageToLog("Publish XML Failed - still locked after " & cbMaxTries & " tries (win32 " & nWin32Err & ") [" & xmlPath & "]", True)
+                AddMessageToLog("Publish XML Failed - still locked after " & nMaxTries & " tries (win32 " & nWin32Err & ") [" & xmlPath & "]", True)
                 Return False
             End If
 
@@ -902,7 +899,7 @@ Partial Public Class frmMain
             Thread.Sleep(nSleepTime + rndPublishJitter.Next(0, 20))
             nSleepTime = Math.Min(nSleepTime * 2, 200) 'Cap at 200 msecs
             nTry += 1
-        Loop While nTry <= cbMaxTries
+        Loop While nTry <= nMaxTries
 
         Return False
     End Function

@@ -727,7 +727,7 @@ Partial Public Class frmMain
                         k = _JTokens.Count
 
                         ' Walks matches from the last backwards and keeps at most 4, newest first.
-                        ' Plays that RetrurnEventDetails rejects don't count, so the walk goes
+                        ' Plays that ReturnEventDetails rejects don't count, so the walk goes
                         ' further back. Example: with 6 matching plays and the 5th rejected, it
                         ' keeps 6, 4, 3, 2.
                         Do While k >= 1
@@ -736,7 +736,7 @@ Partial Public Class frmMain
 
                             Dim tAB As New clsAtBatResult
 
-                            If RetrurnEventDetails(_JTokens.ElementAtOrDefault(k - 1).ToString, tAB) Then
+                            If ReturnEventDetails(_JTokens.ElementAtOrDefault(k - 1).ToString, tAB) Then
                                 tP.AtBatResults.Add(tAB)
                             End If
                             k -= 1

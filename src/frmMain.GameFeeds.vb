@@ -716,12 +716,12 @@ Partial Public Class frmMain
 
                     Dim sBatterID As String = ""
                     Dim sPitcherID As String = ""
-                    Dim sTeamAtBatID As String = ""
-                    Dim sTeamNotAtBatID As String = ""
+                    Dim sDefenseTeamID As String = ""
+                    Dim sOffenseTeamID As String = ""
 
-                    LocateCurrentBatterPitcherTeamIDAtBat(BoxScoreJSON, sBatterID, sPitcherID, sTeamAtBatID, sTeamNotAtBatID)
+                    LocateCurrentBatterPitcherTeamIDAtBat(BoxScoreJSON, sBatterID, sPitcherID, sDefenseTeamID, sOffenseTeamID)
 
-                    ' Only the side whose API_ID matches sTeamAtBatID is updated, comparing
+                    ' Only the side whose API_ID matches sDefenseTeamID is updated, comparing
                     ' without case or surrounding spaces. If neither matches, both teams keep
                     ' their earlier RecentPitcher and RecentBatter.
                     Dim pitcher As New clsPlayer
@@ -729,12 +729,12 @@ Partial Public Class frmMain
                     '---------------------------------------------------------------------
                     '	SET RECENT PLAYER INFORMATION
                     '---------------------------------------------------------------------
-                    If ExportCLS.HomeTeam.API_ID.Trim.ToLower = sTeamAtBatID.Trim.ToLower Then
+                    If ExportCLS.HomeTeam.API_ID.Trim.ToLower = sDefenseTeamID.Trim.ToLower Then
                         ReadPitcherInfo(BoxScoreJSON, "home", sPitcherID.Trim.ToLower, pitcher)
                         If pitcher IsNot Nothing Then
                             ExportCLS.HomeTeam.RecentPitcher = pitcher
                         End If
-                    ElseIf ExportCLS.GuestTeam.API_ID.Trim.ToLower = sTeamAtBatID.Trim.ToLower Then
+                    ElseIf ExportCLS.GuestTeam.API_ID.Trim.ToLower = sDefenseTeamID.Trim.ToLower Then
                         ReadPitcherInfo(BoxScoreJSON, "away", sPitcherID.Trim.ToLower, pitcher)
                         If pitcher IsNot Nothing Then
                             ExportCLS.GuestTeam.RecentPitcher = pitcher
@@ -744,7 +744,7 @@ Partial Public Class frmMain
                     Dim batter As New clsPlayer
                     ' The batter is read from the other side's data and stored on that side's
                     ' team, so a home match updates the guest team's RecentBatter.
-                    If ExportCLS.HomeTeam.API_ID.Trim.ToLower = sTeamAtBatID.Trim.ToLower Then
+                    If ExportCLS.HomeTeam.API_ID.Trim.ToLower = sDefenseTeamID.Trim.ToLower Then
                         ReadBatterInfo(BoxScoreJSON, "away", sBatterID.Trim.ToLower, batter)
                         ReadBatterAtBats(BoxScoreJSON, sBatterID.Trim.ToLower, batter)
 
@@ -752,7 +752,7 @@ Partial Public Class frmMain
                             ExportCLS.GuestTeam.RecentBatter = batter
                         End If
 
-                    ElseIf ExportCLS.GuestTeam.API_ID.Trim.ToLower = sTeamAtBatID.Trim.ToLower Then
+                    ElseIf ExportCLS.GuestTeam.API_ID.Trim.ToLower = sDefenseTeamID.Trim.ToLower Then
                         ReadBatterInfo(BoxScoreJSON, "home", sBatterID.Trim.ToLower, batter)
                         ReadBatterAtBats(BoxScoreJSON, sBatterID.Trim.ToLower, batter)
 

@@ -123,16 +123,16 @@ Partial Public Class frmMain
             'Find Stats do it twice for seasonStats then stats
             Dim sstats As String = ""
 
-            ' X only selects which pass is running; it is not used in any path.
-            Dim X As Integer = 0
+            ' iPass only selects which pass is running; it is not used in any path.
+            Dim iPass As Integer = 0
 
             'seasonStats
-            For X = 1 To 2
+            For iPass = 1 To 2
                 ' Pass 1 reads season totals into the seastats_ fields, and pass 2 reads the
                 ' current game into the stats_ fields. No field is written on both passes, so
                 ' swapping the pass order would not change the result. Every lookup still runs on
                 ' both passes, even when only one pass keeps the value.
-                If X = 1 Then
+                If iPass = 1 Then
                     sstats = "seasonStats"
                 Else
                     sstats = "stats"

@@ -202,7 +202,6 @@ Partial Public Class frmMain
                                         ' the new player lands at index 3. When Players is Nothing
                                         ' the length is 0 and ReDim creates a single slot.
                                         ReDim Preserve ExportCLS.HomeTeam.Players(iHomePlayerLength)
-                                        ExportCLS.HomeTeam.Players(ExportCLS.HomeTeam.Players.Length - 1) = New clsPlayer
                                         ExportCLS.HomeTeam.Players(ExportCLS.HomeTeam.Players.Length - 1) = cPlayer
 
                                     End If
@@ -242,7 +241,6 @@ Partial Public Class frmMain
                                             ' roster: length 3 becomes 4 and the new player goes
                                             ' at index 3.
                                             ReDim Preserve ExportCLS.GuestTeam.Players(iGuestPlayerLength)
-                                            ExportCLS.GuestTeam.Players(ExportCLS.GuestTeam.Players.Length - 1) = New clsPlayer
                                             ExportCLS.GuestTeam.Players(ExportCLS.GuestTeam.Players.Length - 1) = cPlayer
 
                                         End If

@@ -30,6 +30,7 @@ Partial Public Class frmMain
 
     Private Shared ReadOnly rndPublishJitter As New Random()
 
+    'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents lblTeamID As System.Windows.Forms.Label
@@ -95,8 +96,8 @@ Partial Public Class frmMain
         ' Settings are saved even when the close was cancelled above.
         SaveSettingsXML()
     End Sub
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Text = "MLBAM API Translator (v" & Application.ProductVersion.ToString() & ")"
+    Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Me.Text = "MLBAM API Translator (v" & Application.ProductVersion & ")"
 
         Call AddMessageToLog(" Application Start ", False)
         Call AddMessageToLog("Reading Settings..", False)
@@ -149,7 +150,7 @@ Partial Public Class frmMain
 
     Private Sub DefineExportFolder(ByRef sPath As String)
         'How about a more stealth location?
-        sPath = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData).ToString
+        sPath = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
         sPath &= "\ObraVia\tmpStatCrew\"
 
         ' When the default folder already exists, it is used without showing the dialog.
@@ -163,7 +164,7 @@ Partial Public Class frmMain
                     sPath &= "\"
                 End If
             Else
-                ' Cancelling the dialog leaves an empty path, which Form1_Load treats as fatal.
+                ' Cancelling the dialog leaves an empty path, which frmMain_Load treats as fatal.
                 sPath = ""
             End If
         End If
@@ -375,7 +376,7 @@ Partial Public Class frmMain
         Dim iOTS_GameBox As Integer = 1
 
         ' Slots 1 to 4 match the four pairs of OTS text boxes copied into args.
-        Do While iOTS_GameBox <= 4
+        Do While iOTS_GameBox <= iNumberOfOTSGamesSupported
             Dim sOTS_URL As String = ""
             ' sOTS_URL stays empty for a slot without a valid league and team ID, and GetOTSJSON
             ' returns False on an empty URL, so that slot makes no network call.
