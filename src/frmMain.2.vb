@@ -402,17 +402,17 @@ Partial Public Class frmMain
     ''' This returns True only for a 200 response with a non-blank body, and sJSON is set only in
     ''' that case. Every failure is logged and returns False, never throws.
     ''' </summary>
-    Private Function GetOTSJSON(ByRef sJSON As String, ByVal API_URL As String) As Boolean
-        If API_URL.Trim = "" Then Return False
+    Private Function GetOTSJSON(ByRef sJSON As String, ByVal sURL As String) As Boolean
+        If sURL.Trim = "" Then Return False
 
-        AddMessageToLog("Loading OTS JSON from " & API_URL, False)
+        AddMessageToLog("Loading OTS JSON from " & sURL, False)
 
         Try
 
             ' This changes the protocol for the whole process, not just this request, and it is
             ' set again on every call.
             Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12 'Need to force TSL 1.2 - sometimes causes error
-            Dim loHTTPReq As HttpWebRequest = CType(WebRequest.Create(API_URL), HttpWebRequest)
+            Dim loHTTPReq As HttpWebRequest = CType(WebRequest.Create(sURL), HttpWebRequest)
             loHTTPReq.Method = "GET"
 
             Try
@@ -510,14 +510,14 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Function GetOTSGameGUMBO_JSON(ByVal API_URL As String, ByRef sOTSJSON As String) As Boolean
+    Private Function GetOTSGameGUMBO_JSON(ByVal sURL As String, ByRef sOTSJSON As String) As Boolean
 
-        AddMessageToLog("Loading OTS JSON from " & API_URL, False)
+        AddMessageToLog("Loading OTS JSON from " & sURL, False)
 
         Try
 
             Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12 'Need to force TSL 1.2 - sometimes causes error
-            Dim loHTTPReq As HttpWebRequest = CType(WebRequest.Create(API_URL), HttpWebRequest)
+            Dim loHTTPReq As HttpWebRequest = CType(WebRequest.Create(sURL), HttpWebRequest)
             loHTTPReq.Method = "GET"
 
             Try

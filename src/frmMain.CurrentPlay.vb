@@ -347,8 +347,8 @@ Partial Public Class frmMain
     Private Sub FindTeamAtBat(ByRef _JObject As JObject, ByRef sTeamAtBat As String)
 
         Dim _JToken As JToken = Nothing
-        Dim sPlayerHomeID As String = ""
-        Dim sPlayerAwayID As String = ""
+        Dim sHomeTeamID As String = ""
+        Dim sAwayTeamID As String = ""
 
         Dim sOffenseTeamID As String = ""
         Try
@@ -365,27 +365,27 @@ Partial Public Class frmMain
             Try
                 _JToken = _JObject.SelectToken("$.gameData.teams.away.id")
                 If _JToken IsNot Nothing Then
-                    sPlayerAwayID = _JToken.ToString
+                    sAwayTeamID = _JToken.ToString
                 End If
             Catch ex As Exception
-                sPlayerAwayID = ""
+                sAwayTeamID = ""
             End Try
 
             Try
                 _JToken = _JObject.SelectToken("$.gameData.teams.home.id")
                 If _JToken IsNot Nothing Then
-                    sPlayerHomeID = _JToken.ToString
+                    sHomeTeamID = _JToken.ToString
                 End If
             Catch ex As Exception
-                sPlayerHomeID = ""
+                sHomeTeamID = ""
             End Try
 
             ' If either team id is missing, sTeamAtBat is left as the caller passed it.
-            If sPlayerAwayID.Trim <> "" And sPlayerHomeID.Trim <> "" Then
+            If sAwayTeamID.Trim <> "" And sHomeTeamID.Trim <> "" Then
                 ' Ids are compared trimmed and case-insensitively.
-                If sOffenseTeamID.Trim.ToLower = sPlayerAwayID.Trim.ToLower Then
+                If sOffenseTeamID.Trim.ToLower = sAwayTeamID.Trim.ToLower Then
                     sTeamAtBat = "away"
-                ElseIf sOffenseTeamID.Trim.ToLower = sPlayerHomeID.Trim.ToLower Then
+                ElseIf sOffenseTeamID.Trim.ToLower = sHomeTeamID.Trim.ToLower Then
                     sTeamAtBat = "home"
                 Else
                     ' An offense id that matches neither team yields "", which

@@ -12,15 +12,15 @@ Partial Public Class frmMain
     ''' Fetches the address with GET. Returns True, with the body in sOTSJSON, only for a 200
     ''' response with a non-blank body. Every error is logged and returns False.
     ''' </summary>
-    Private Function GetOTSGameGUMBO_JSON(API_URL As String, ByRef sOTSJSON As String) As Boolean
+    Private Function GetOTSGameGUMBO_JSON(sURL As String, ByRef sOTSJSON As String) As Boolean
 
-        AddMessageToLog("Loading OTS JSON from " & API_URL, False)
+        AddMessageToLog("Loading OTS JSON from " & sURL, False)
 
         Try
             ' This sets the protocol for every later request in the process, not just this one.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
-            Dim Req As HttpWebRequest = WebRequest.Create(API_URL)
+            Dim Req As HttpWebRequest = WebRequest.Create(sURL)
             Req.Method = "GET"
             ' Timeout bounds GetResponse, and ReadWriteTimeout bounds each read from the stream.
             ' Both are 5000 ms.
@@ -459,8 +459,6 @@ Partial Public Class frmMain
 
                 ' With exactly one game, its gamePk is added whatever its state.
                 If iGames = 1 Then
-
-                    Dim gameStatus As New clsGameStatus
                     Try
                         _JToken = _JObject.SelectToken("$.dates[0].games[0].gamePk")
                     Catch ex As Exception
@@ -478,8 +476,6 @@ Partial Public Class frmMain
                     ' taken. At most one gamePk is added. Example: states Final, Live, Preview add
                     ' the second game's gamePk.
                     For i = 0 To iGames - 1 Step 1
-
-                        Dim gameStatus As New clsGameStatus
                         Try
                             _JToken = _JObject.SelectToken("$.dates[0].games[" & i.ToString & "].status.abstractGameState")
                         Catch ex As Exception
@@ -812,11 +808,7 @@ Partial Public Class frmMain
 
                         ExportCLS.CurrentBatter = currentBatter
                     Else
-                        If ExportCLS IsNot Nothing Then
-                            ExportCLS.CurrentBatter = New clsPlayer
-                        Else
-                            ExportCLS.CurrentBatter = New clsPlayer
-                        End If
+                        ExportCLS.CurrentBatter = New clsPlayer
                     End If
 
                     'current pitcher

@@ -489,11 +489,11 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Function GetOTSJSON(ByRef sJSON As String, ByVal API_URL As String) As Boolean
-        If API_URL.Trim = "" Then
+    Private Function GetOTSJSON(ByRef sJSON As String, ByVal sURL As String) As Boolean
+        If sURL.Trim = "" Then
             Return False
         Else
-            AddMessageToLog("Loading OTS JSON from " & API_URL, False)
+            AddMessageToLog("Loading OTS JSON from " & sURL, False)
         End If
 
         Try
@@ -501,7 +501,7 @@ Partial Public Class frmMain
             System.Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 
             Dim wrGETURL As Net.HttpWebRequest
-            wrGETURL = DirectCast(System.Net.WebRequest.Create(API_URL), System.Net.HttpWebRequest)
+            wrGETURL = DirectCast(System.Net.WebRequest.Create(sURL), System.Net.HttpWebRequest)
             wrGETURL.Method = "GET"
 
             ' Enforce 5-second timeouts before any network call.
